@@ -1,0 +1,47 @@
+Imports System.IO
+Module ExportDataUtilModule
+    ''' <summary>
+    ''' Appends one line to Log\[logFolderName\]logFileName_ddMMyyyy.txt under the startup folder. A
+    ''' new file starts each day.
+    ''' </summary>
+    Friend Function WriteTextToExportLogFile(ByVal logFolderName As String, ByVal logFileName As String, ByVal strData As String) As Boolean
+        Dim usaCulture As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
+
+        Dim fs As System.IO.FileStream
+
+        Dim rFile As String
+        Dim objWriter As System.IO.StreamWriter
+        Dim ex As Exception
+
+        Dim strFilePath As String = System.Windows.Forms.Application.StartupPath & System.IO.Path.DirectorySeparatorChar & "Log"
+
+        If logFolderName <> "" Then
+            strFilePath = strFilePath & System.IO.Path.DirectorySeparatorChar & logFolderName
+            ' CreateDirectory also creates a missing Log folder. With an empty logFolderName,
+            ' nothing is created, so Log must already exist.
+            If System.IO.Directory.Exists(strFilePath) = False Then
+                System.IO.Directory.CreateDirectory(strFilePath)
+            End If
+        End If
+
+        ' InvariantCulture keeps the file-name date Gregorian whatever the machine's locale. The
+        ' line timestamp below uses the current culture.
+        strFilePath = strFilePath & System.IO.Path.DirectorySeparatorChar & logFileName & "_" & Now.ToString("ddMMyyyy", usaCulture) & ".txt"
+
+        Try
+            fs = New System.IO.FileStream(strFilePath, FileMode.Append, FileAccess.Write, FileShare.Write)
+            objWriter = New System.IO.StreamWriter(fs)
+
+            rFile = " At " + Format(Now(), "dd-MM-yyyy HH:mm:ss") + vbTab + strData
+            objWriter.WriteLine(rFile)
+            objWriter.Close()
+            fs.Close()
+        Catch ex
+            ' Only open or write failures return False. Directory creation sits outside Try and
+            ' throws.
+            Return False
+        End Try
+        Return True
+    End Function
+
+End Module

@@ -1,0 +1,176 @@
+Partial Friend Class frmExportSaleToAirport
+    Inherits System.Windows.Forms.Form
+
+    'Form Overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    Friend WithEvents fbdExportSale As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents lblProductName As System.Windows.Forms.Label
+    Friend WithEvents pnlHeader As ExtendedDotNET.Controls.Panels.Panel
+    Friend WithEvents picHeader As System.Windows.Forms.PictureBox
+    Friend WithEvents lblHeader As System.Windows.Forms.Label
+    Friend WithEvents xcmdExportData As MyXPButton.MyXPButton
+    Friend WithEvents xcmdCancel As MyXPButton.MyXPButton
+    Friend WithEvents dtpExportSaleDate As System.Windows.Forms.DateTimePicker
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmExportSaleToAirport))
+        Me.lblProductName = New System.Windows.Forms.Label
+        Me.pnlHeader = New ExtendedDotNET.Controls.Panels.Panel
+        Me.picHeader = New System.Windows.Forms.PictureBox
+        Me.lblHeader = New System.Windows.Forms.Label
+        Me.xcmdExportData = New MyXPButton.MyXPButton
+        Me.xcmdCancel = New MyXPButton.MyXPButton
+        Me.dtpExportSaleDate = New System.Windows.Forms.DateTimePicker
+        Me.fbdExportSale = New System.Windows.Forms.FolderBrowserDialog
+        Me.pnlHeader.SuspendLayout()
+        CType(Me.picHeader, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'lblProductName
+        '
+        Me.lblProductName.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblProductName.ForeColor = System.Drawing.Color.Navy
+        Me.lblProductName.Location = New System.Drawing.Point(20, 113)
+        Me.lblProductName.Name = "lblProductName"
+        Me.lblProductName.Size = New System.Drawing.Size(130, 24)
+        Me.lblProductName.TabIndex = 80
+        Me.lblProductName.Text = "วันที่ขาย"
+        '
+        'pnlHeader
+        '
+        Me.pnlHeader.Border = True
+        Me.pnlHeader.BorderColor = System.Drawing.Color.Gray
+        Me.pnlHeader.BorderWidth = 1
+        Me.pnlHeader.Caption = False
+        Me.pnlHeader.CaptionBeginColor = System.Drawing.Color.Red
+        Me.pnlHeader.CaptionEndColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(165, Byte), Integer), CType(CType(78, Byte), Integer))
+        Me.pnlHeader.CaptionGradientDirection = System.Drawing.Drawing2D.LinearGradientMode.Horizontal
+        Me.pnlHeader.CaptionHeight = 24
+        Me.pnlHeader.CaptionText = "Panel"
+        Me.pnlHeader.CaptionTextAlignment = System.Drawing.StringAlignment.Near
+        Me.pnlHeader.CaptionTextColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.pnlHeader.Controls.Add(Me.picHeader)
+        Me.pnlHeader.Controls.Add(Me.lblHeader)
+        Me.pnlHeader.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pnlHeader.Font = New System.Drawing.Font("Arial", 14.0!)
+        Me.pnlHeader.GradientDirection = System.Drawing.Drawing2D.LinearGradientMode.Horizontal
+        Me.pnlHeader.GradientEnd = System.Drawing.Color.FromArgb(CType(CType(175, Byte), Integer), CType(CType(210, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.pnlHeader.GradientStart = System.Drawing.Color.FromArgb(CType(CType(227, Byte), Integer), CType(CType(239, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.pnlHeader.IconVisible = False
+        Me.pnlHeader.Location = New System.Drawing.Point(0, 0)
+        Me.pnlHeader.Name = "pnlHeader"
+        Me.pnlHeader.PanelIcon = Nothing
+        Me.pnlHeader.Size = New System.Drawing.Size(515, 67)
+        Me.pnlHeader.Style = ExtendedDotNET.Controls.BorderStyle.System
+        Me.pnlHeader.TabIndex = 3
+        Me.pnlHeader.TextAntialias = True
+        '
+        'picHeader
+        '
+        Me.picHeader.BackColor = System.Drawing.Color.Transparent
+        Me.picHeader.Image = CType(resources.GetObject("picHeader.Image"), System.Drawing.Image)
+        Me.picHeader.Location = New System.Drawing.Point(24, 8)
+        Me.picHeader.Name = "picHeader"
+        Me.picHeader.Size = New System.Drawing.Size(51, 50)
+        Me.picHeader.TabIndex = 47
+        Me.picHeader.TabStop = False
+        '
+        'lblHeader
+        '
+        Me.lblHeader.AutoSize = True
+        Me.lblHeader.BackColor = System.Drawing.Color.Transparent
+        Me.lblHeader.Font = New System.Drawing.Font("Browallia New", 21.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(222, Byte))
+        Me.lblHeader.ForeColor = System.Drawing.Color.Navy
+        Me.lblHeader.Location = New System.Drawing.Point(100, 14)
+        Me.lblHeader.Name = "lblHeader"
+        Me.lblHeader.Size = New System.Drawing.Size(291, 38)
+        Me.lblHeader.TabIndex = 0
+        Me.lblHeader.Text = "Export ข้อมูลขายเป็น Text File"
+        '
+        'xcmdExportData
+        '
+        Me.xcmdExportData.AdjustImageLocation = New System.Drawing.Point(0, 0)
+        Me.xcmdExportData.BackColor = System.Drawing.Color.Transparent
+        Me.xcmdExportData.BtnShape = MyXPButton.emunType.BtnShape.Rectangle
+        Me.xcmdExportData.BtnStyle = MyXPButton.emunType.XPStyle.Default
+        Me.xcmdExportData.ButtonColorA = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(248, Byte), Integer))
+        Me.xcmdExportData.ButtonColorB = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.xcmdExportData.Font = New System.Drawing.Font("Arial", 15.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.xcmdExportData.ForeColor = System.Drawing.Color.Navy
+        Me.xcmdExportData.Image = CType(resources.GetObject("xcmdExportData.Image"), System.Drawing.Image)
+        Me.xcmdExportData.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.xcmdExportData.Location = New System.Drawing.Point(69, 206)
+        Me.xcmdExportData.Name = "xcmdExportData"
+        Me.xcmdExportData.Size = New System.Drawing.Size(157, 54)
+        Me.xcmdExportData.TabIndex = 1
+        Me.xcmdExportData.Text = "OK"
+        Me.xcmdExportData.UseVisualStyleBackColor = False
+        '
+        'xcmdCancel
+        '
+        Me.xcmdCancel.AdjustImageLocation = New System.Drawing.Point(0, 0)
+        Me.xcmdCancel.BackColor = System.Drawing.Color.Transparent
+        Me.xcmdCancel.BtnShape = MyXPButton.emunType.BtnShape.Rectangle
+        Me.xcmdCancel.BtnStyle = MyXPButton.emunType.XPStyle.Flat
+        Me.xcmdCancel.ButtonColorA = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(248, Byte), Integer))
+        Me.xcmdCancel.ButtonColorB = System.Drawing.Color.FromArgb(CType(CType(240, Byte), Integer), CType(CType(240, Byte), Integer), CType(CType(234, Byte), Integer))
+        Me.xcmdCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.xcmdCancel.Font = New System.Drawing.Font("Arial", 15.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.xcmdCancel.ForeColor = System.Drawing.Color.Maroon
+        Me.xcmdCancel.Image = CType(resources.GetObject("xcmdCancel.Image"), System.Drawing.Image)
+        Me.xcmdCancel.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.xcmdCancel.Location = New System.Drawing.Point(288, 206)
+        Me.xcmdCancel.Name = "xcmdCancel"
+        Me.xcmdCancel.Size = New System.Drawing.Size(157, 54)
+        Me.xcmdCancel.TabIndex = 2
+        Me.xcmdCancel.Text = "Cancel"
+        Me.xcmdCancel.UseVisualStyleBackColor = False
+        '
+        'dtpExportSaleDate
+        '
+        Me.dtpExportSaleDate.CalendarForeColor = System.Drawing.Color.Navy
+        Me.dtpExportSaleDate.CalendarTitleForeColor = System.Drawing.Color.Navy
+        Me.dtpExportSaleDate.Font = New System.Drawing.Font("Tahoma", 15.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.dtpExportSaleDate.Location = New System.Drawing.Point(156, 109)
+        Me.dtpExportSaleDate.Name = "dtpExportSaleDate"
+        Me.dtpExportSaleDate.Size = New System.Drawing.Size(298, 33)
+        Me.dtpExportSaleDate.TabIndex = 0
+        '
+        'frmExportSaleToAirport
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.BackColor = System.Drawing.Color.Lavender
+        Me.ClientSize = New System.Drawing.Size(515, 421)
+        Me.Controls.Add(Me.dtpExportSaleDate)
+        Me.Controls.Add(Me.xcmdExportData)
+        Me.Controls.Add(Me.xcmdCancel)
+        Me.Controls.Add(Me.pnlHeader)
+        Me.Controls.Add(Me.lblProductName)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmExportSaleToAirport"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Export ข้อมูลขายเป็น Text File"
+        Me.pnlHeader.ResumeLayout(False)
+        Me.pnlHeader.PerformLayout()
+        CType(Me.picHeader, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class
