@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Globalization
 
 Partial Friend Class frmExportSaleToAirport
-    Private clsVariable As POSExportDataToOtherSystem.ClassGlobalVariable
+    Private clsVariable As ClassGlobalVariable
 
     Private _clickCancel As Boolean
 
@@ -15,7 +15,7 @@ Partial Friend Class frmExportSaleToAirport
         End Get
     End Property
 
-    Public Sub New(ByVal clsGlobalVariable As POSExportDataToOtherSystem.ClassGlobalVariable)
+    Public Sub New(ByVal clsGlobalVariable As ClassGlobalVariable)
         MyBase.New()
 
         'This call is required by the Windows Form Designer.

@@ -33,3 +33,10 @@ Module GlobalVariable
     Friend Const EXPORTTEXTFILE_INVENTORYONCLOUD_PRODUCT As Integer = 6
     Friend Const EXPORTTEXTFILE_INVENTORYONCLOUD_MATERIAL As Integer = 7
 End Module
+
+''' <summary>
+''' The outside system an export object is set up for. None until one is chosen.
+''' </summary>
+Public Enum ExportDataToOtherSystemType
+    None = 0
+End Enum
