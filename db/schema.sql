@@ -84,8 +84,18 @@ CREATE TABLE OrderTransaction (
   TransactionExcludeVAT DECIMAL(18,4) NOT NULL DEFAULT 0,
   ServiceCharge         DECIMAL(18,4) NOT NULL DEFAULT 0,
   ServiceChargeVAT      DECIMAL(18,4) NOT NULL DEFAULT 0,
+  MemberID              INT           NOT NULL DEFAULT 0,   -- 0 = no member (BuzzeBee stand-in)
   PRIMARY KEY (TransactionID, ComputerID),
   KEY ix_ot_saledate_shop (SaleDate, ShopID)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE OrderTransactionFront (                     -- read by the BuzzeBee stand-in (isFrontTable)
+  TransactionID INT  NOT NULL,
+  ComputerID    INT  NOT NULL,
+  ShopID        INT  NOT NULL,
+  SaleDate      DATE NOT NULL,
+  MemberID      INT  NOT NULL DEFAULT 0,
+  PRIMARY KEY (TransactionID, ComputerID)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
 CREATE TABLE OrderDetail (
@@ -143,6 +153,7 @@ CREATE TABLE PayDetailFront (
   TransactionID INT         NOT NULL,
   ComputerID    INT         NOT NULL,
   PayDetailID   INT         NOT NULL,
+  Amount        DECIMAL(18,4) NOT NULL DEFAULT 0,       -- read by the BuzzeBee stand-in
   ChequeNumber  VARCHAR(50) NULL,
   PRIMARY KEY (TransactionID, ComputerID, PayDetailID)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
