@@ -153,8 +153,8 @@ CREATE TABLE PayDetailFront (
   TransactionID INT         NOT NULL,
   ComputerID    INT         NOT NULL,
   PayDetailID   INT         NOT NULL,
-  Amount        DECIMAL(18,4) NOT NULL DEFAULT 0,       -- read by the BuzzeBee stand-in
   ChequeNumber  VARCHAR(50) NULL,
+  Amount        DECIMAL(18,4) NOT NULL DEFAULT 0,       -- read by the BuzzeBee stand-in
   PRIMARY KEY (TransactionID, ComputerID, PayDetailID)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
