@@ -22,10 +22,10 @@ Public Class POSExportSaleStockMaterial
 
 
     ''' <summary>
-    ''' Folds the detail rows into one entry per ProductLevelID and DocumentDate, each holding its
-    ''' material lines. This only works because the query sorts by level code and then date, so rows
-    ''' of one group arrive together; a different sort order would split a group into several
-    ''' entries.
+    ''' Folds the detail rows into one entry per ProductLevelID, DocumentDate and mapping code, each
+    ''' holding its material lines. This only works because the query sorts by level code, date and
+    ''' then mapping code, so rows of one group arrive together; a different sort order would split a
+    ''' group into several entries.
     ''' </summary>
     Private Shared Function ListSaleStockMaterialData(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection, ByVal shopID As Integer,
                                                           ByVal defaultDocumentMappingCode As String,
@@ -38,16 +38,17 @@ Public Class POSExportSaleStockMaterial
         Dim retList As New List(Of SaleStockMaterial_Data)
         Dim saleStockMaterialData As New SaleStockMaterial_Data
         For I = 0 To dt.Rows.Count - 1
+            ' CStr on DBNull throws InvalidCastException, so nulls are turned into "" in the
+            ' row first.
+            If IsDBNull(dt.Rows(I).Item("MappingCode")) Then dt.Rows(I).Item("MappingCode") = ""
+            ' An unmapped document type falls back to the configured default, so every
+            ' exported line carries a mapping code.
+            If dt.Rows(I).Item("MappingCode") = "" Then dt.Rows(I).Item("MappingCode") = defaultDocumentMappingCode
             ' Rows are compared with the previous row only, not looked up, so the sort order
             ' decides the grouping.
-            If lastProductLevelID <> dt.Rows(I).Item("ProductLevelID") Or lastDate <> dt.Rows(I).Item("DocumentDate") Then
-                ' CStr on DBNull throws InvalidCastException, so nulls are turned into "" in the
-                ' row first.
+            If lastProductLevelID <> dt.Rows(I).Item("ProductLevelID") Or lastDate <> dt.Rows(I).Item("DocumentDate") Or _
+               saleStockMaterialData.DocumentTypeMappingCode <> dt.Rows(I).Item("MappingCode") Then
                 If IsDBNull(dt.Rows(I).Item("ProductLevelCode")) Then dt.Rows(I).Item("ProductLevelCode") = ""
-                If IsDBNull(dt.Rows(I).Item("MappingCode")) Then dt.Rows(I).Item("MappingCode") = ""
-                ' An unmapped document type falls back to the configured default, so every
-                ' exported line carries a mapping code.
-                If dt.Rows(I).Item("MappingCode") = "" Then dt.Rows(I).Item("MappingCode") = defaultDocumentMappingCode
                 saleStockMaterialData = New SaleStockMaterial_Data
                 saleStockMaterialData.ShopID = CInt(dt.Rows(I).Item("ProductLevelID"))
                 saleStockMaterialData.ShopCode = CStr(dt.Rows(I).Item("ProductLevelCode"))

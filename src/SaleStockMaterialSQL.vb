@@ -7,8 +7,9 @@ Imports MySql.Data.MySqlClient
 Public Class SaleStockMaterialSQL
     ''' <summary>
     ''' Returns material movements of one shop between startDate and endDate inclusive. Only
-    ''' documents with DocumentStatus 2 and types 20 or 21 are included, with UnitSmallAmount summed
-    ''' per mapping, material, level, movement and date.
+    ''' documents with DocumentStatus 2 and types 20, 21 or the sale and void types listed in
+    ''' PaymentTypeMaterialDocument are included, with UnitSmallAmount summed per mapping,
+    ''' material, level, movement and date.
     ''' </summary>
     Friend Shared Function GetStockMaterialDetail(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection,
                                                   ByVal shopID As Integer, ByVal startDate As String, ByVal endDate As String) As DataTable
@@ -19,7 +20,7 @@ Public Class SaleStockMaterialSQL
         Dim oDocumentType As String = ""
         Dim I As Integer
         For I = 0 To oDt.Rows.Count - 1
-            selText = selText & oDt.Rows(I).Item("SaleDocumentTypeID") & ", " & oDt.Rows(I).Item("VoidDocumentTypeID") & ", "
+            oDocumentType = oDocumentType & oDt.Rows(I).Item("SaleDocumentTypeID") & ", " & oDt.Rows(I).Item("VoidDocumentTypeID") & ", "
         Next
         oDocumentType = oDocumentType & "20,21"
 
