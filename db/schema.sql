@@ -241,8 +241,8 @@ CREATE TABLE Materials (
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
 CREATE TABLE PaymentTypeMaterialDocument (
-  SaleDocumentTypeID INT NULL,
-  VoidDocumentTypeID INT NULL
+  SaleDocumentTypeID INT NOT NULL,                       -- both joined into an IN (...) list
+  VoidDocumentTypeID INT NOT NULL
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
 -- ===================== Export_Sale_* (filled by POSCalculateDataForExport, outside this repo) =====================
