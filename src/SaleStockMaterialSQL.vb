@@ -26,7 +26,7 @@ Public Class SaleStockMaterialSQL
 
         ' LangID = 1 keeps one DocumentType row per type so the join does not multiply amounts per
         ' language. The left join leaves MappingCode null for unmapped types. The sort on level
-        ' code and then date is what the caller's grouping depends on.
+        ' code, date and then mapping code is what the caller's grouping depends on.
         selText = "SELECT md.MappingCode, m.MaterialCode, m.MaterialName, pl.ProductLevelID, pl.ProductLevelCode, pl.ProductLevelName, " & _
                   " dt.MovementInStock, d.DocumentDate, Sum(dd.UnitSmallAmount) as UnitSmallAmount FROM Document d INNER JOIN DocDetail dd ON d.DocumentID = dd.DocumentID AND d.ShopID = dd.ShopID " & _
                   " INNER JOIN Materials m ON dd.ProductID = m.MaterialID " & _
