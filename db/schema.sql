@@ -136,6 +136,7 @@ CREATE TABLE PayDetail (
   CreditCardNo  VARCHAR(50)   NOT NULL DEFAULT '',
   IsFromEDC     TINYINT       NOT NULL DEFAULT 0,
   ChequeNumber  VARCHAR(50)   NULL,
+  CreditCardType INT          NOT NULL DEFAULT 0,         -- -> CreditCardType.CCTypeID (POSCalculateDataForExport)
   PRIMARY KEY (TransactionID, ComputerID, PayDetailID)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
@@ -143,9 +144,18 @@ CREATE TABLE PayDetailFront (
   TransactionID INT         NOT NULL,
   ComputerID    INT         NOT NULL,
   PayDetailID   INT         NOT NULL,
+  PayTypeID     INT           NOT NULL DEFAULT 0,         -- PayTypeID, Amount, CreditCardType: POSCalculateDataForExport
+  Amount        DECIMAL(18,4) NOT NULL DEFAULT 0,
+  CreditCardType INT          NOT NULL DEFAULT 0,
   ChequeNumber  VARCHAR(50) NULL,
   PRIMARY KEY (TransactionID, ComputerID, PayDetailID)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- The front program's tables of sales not yet moved to the ones above, of the same shape; read by
+-- POSCalculateDataForExport when isFrontTable (AOT_RequestRCCode).
+CREATE TABLE OrderTransactionFront LIKE OrderTransaction;
+CREATE TABLE OrderDetailFront LIKE OrderDetail;
+CREATE TABLE OrderDiscountDetailFront LIKE OrderDiscountDetail;
 
 CREATE TABLE CreditCardType (
   CCTypeID       INT          NOT NULL,

@@ -89,28 +89,90 @@ Namespace RCAgentNameSpace
         Public receiptPayments As List(Of ReceiptPayment)
     End Class
 
+    ''' <summary>
+    ''' The POS side of the RC service. A POS is registered when every field of its config is
+    ''' filled; a registered POS can log in and out, and while logged in it gets an RC code for each
+    ''' receipt that has a tax invoice number and at least one item. Only codes it issued can be
+    ''' confirmed as printed.
+    ''' </summary>
     Public Class RCAgent
         Public _posErrorMessage As String
         Public _posRegisterStatus As String
 
+        Private _config As RCConfig
+        Private _isLogin As Boolean
+        Private _issuedRcCodes As New List(Of String)
+
         Public Sub New(ByVal config As RCConfig)
-            Throw New NotImplementedException()
+            _config = config
+            Dim missing As New List(Of String)
+            If String.IsNullOrEmpty(config.companyCode) Then missing.Add("companyCode")
+            If String.IsNullOrEmpty(config.shopCode) Then missing.Add("shopCode")
+            If String.IsNullOrEmpty(config.rcServerUrl) Then missing.Add("rcServerUrl")
+            If String.IsNullOrEmpty(config.posId) Then missing.Add("posId")
+            If String.IsNullOrEmpty(config.posName) Then missing.Add("posName")
+            If String.IsNullOrEmpty(config.posIPAddress) Then missing.Add("posIPAddress")
+            If missing.Count = 0 Then
+                _posRegisterStatus = "1"
+                _posErrorMessage = ""
+            Else
+                _posRegisterStatus = "0"
+                _posErrorMessage = "POS not registered, missing " & String.Join(", ", missing)
+            End If
         End Sub
 
+        ''' <summary>An answer with the fields every answer carries; errorCode "" means success.</summary>
+        Private Function Answer(Of T As {ReturnOfSendLoginStatus, New})(ByVal errorCode As String, ByVal text As String) As T
+            Dim result As New T
+            result.rcServerURL = _config.rcServerUrl
+            result.rcServerStatus = If(String.IsNullOrEmpty(_config.rcServerUrl), "0", "1")
+            result.posRegisterStatus = _posRegisterStatus
+            result.error = errorCode
+            If errorCode = "" Then
+                result.status = "1"
+                result.message = text
+                result.errorMessage = ""
+            Else
+                result.status = "0"
+                result.message = ""
+                result.errorMessage = text
+            End If
+            Return result
+        End Function
+
         Public Function SendLoginStatus(ByVal saleDate As Date) As ReturnOfSendLoginStatus
-            Throw New NotImplementedException()
+            If _posRegisterStatus <> "1" Then Return Answer(Of ReturnOfSendLoginStatus)("NOT_REGISTERED", _posErrorMessage)
+            _isLogin = True
+            Return Answer(Of ReturnOfSendLoginStatus)("", "Login " & _config.posId & " for " & saleDate.ToString("yyyy-MM-dd"))
         End Function
 
         Public Function SendLogoutStatus() As ReturnOfSendLogoutStatus
-            Throw New NotImplementedException()
+            If _posRegisterStatus <> "1" Then Return Answer(Of ReturnOfSendLogoutStatus)("NOT_REGISTERED", _posErrorMessage)
+            _isLogin = False
+            Return Answer(Of ReturnOfSendLogoutStatus)("", "Logout " & _config.posId)
         End Function
 
         Public Function RequestRcCode(ByVal receipt As Receipt) As ReturnOfRequestRcCode
-            Throw New NotImplementedException()
+            Dim result As ReturnOfRequestRcCode
+            If Not _isLogin Then
+                result = Answer(Of ReturnOfRequestRcCode)("NOT_LOGIN", "POS is not logged in")
+            ElseIf String.IsNullOrEmpty(receipt.taxInvoice) Then
+                result = Answer(Of ReturnOfRequestRcCode)("NO_TAX_INVOICE", "Receipt has no tax invoice number")
+            ElseIf receipt.receiptItems Is Nothing OrElse receipt.receiptItems.Count = 0 Then
+                result = Answer(Of ReturnOfRequestRcCode)("NO_ITEM", "Receipt has no item")
+            Else
+                result = Answer(Of ReturnOfRequestRcCode)("", "RC code issued")
+                result.rcCode = "RC" & receipt.shopId & "-" & receipt.posName & "-" & receipt.receiptDate.ToString("yyyyMMdd") & "-" & CStr(receipt.refNo).PadLeft(6, "0"c)
+                _issuedRcCodes.Add(result.rcCode)
+                Return result
+            End If
+            result.rcCode = ""
+            Return result
         End Function
 
         Public Function ConfirmPrintRcCode(ByVal rcCode As String) As ReturnOfConfirmPrintRcCode
-            Throw New NotImplementedException()
+            If Not _issuedRcCodes.Contains(rcCode) Then Return Answer(Of ReturnOfConfirmPrintRcCode)("UNKNOWN_RC_CODE", "RC code " & rcCode & " was not issued to this POS")
+            Return Answer(Of ReturnOfConfirmPrintRcCode)("", "RC code " & rcCode & " confirmed")
         End Function
     End Class
 End Namespace
