@@ -38,6 +38,14 @@ Public Class AotTests
         Return CStr(db.List(sql).Rows(0)(0))
     End Function
 
+    ''' <summary>The export object with its agent started, and logged in when login.</summary>
+    Private Shared Function Started(ByVal db As TestDatabase, ByVal login As Boolean) As POSExportDataToOtherSystem.POSExportDataToOtherSystem
+        Dim export As New POSExportDataToOtherSystem.POSExportDataToOtherSystem(db.DBUtil, db.Conn)
+        export.AOT_InitailRCAgent()
+        If login Then export.AOT_SendLogIn("")
+        Return export
+    End Function
+
     <Fact>
     Public Sub SettingsAreReplacedOnSave()
         Using db As TestDatabase = NewShop(1)
@@ -58,18 +66,15 @@ Public Class AotTests
     <Fact>
     Public Sub LoginAndLogoutAreLoggedAndFailWhenNotRegistered()
         Using db As TestDatabase = NewShop(1)
-            Dim export As New POSExportDataToOtherSystem.POSExportDataToOtherSystem(db.DBUtil, db.Conn)
+            Dim export As POSExportDataToOtherSystem.POSExportDataToOtherSystem = Started(db, False)
             Dim text As String = ""
-            export.AOT_InitailRCAgent()
             Assert.True(export.AOT_SendLogIn(text))
             Assert.True(export.AOT_SendLogOut(text))
             Assert.Equal("1:1 4:1", Scalar(db, "SELECT GROUP_CONCAT(SendDataType, ':', Status ORDER BY SendDataType SEPARATOR ' ') FROM ExportSaleToAOT_SendDataLog WHERE ShopID = 2 AND SaleDate = '2026-12-15'"))
         End Using
         Using db As TestDatabase = NewShop(1, "")
-            Dim export As New POSExportDataToOtherSystem.POSExportDataToOtherSystem(db.DBUtil, db.Conn)
             Dim text As String = ""
-            export.AOT_InitailRCAgent()
-            Assert.False(export.AOT_SendLogIn(text))
+            Assert.False(Started(db, False).AOT_SendLogIn(text))
             Assert.Equal("POS not registered, missing rcServerUrl", text)
             Assert.Equal("0", Scalar(db, "SELECT Status FROM ExportSaleToAOT_SendDataLog"))
         End Using
@@ -78,9 +83,8 @@ Public Class AotTests
     <Fact>
     Public Sub RequestStoresTheCodeAndAdvancesTheRefNoOnlyOnSuccess()
         Using db As TestDatabase = NewShop(1)
-            Dim export As New POSExportDataToOtherSystem.POSExportDataToOtherSystem(db.DBUtil, db.Conn)
+            Dim export As POSExportDataToOtherSystem.POSExportDataToOtherSystem = Started(db, False)
             Dim code As String = "", text As String = ""
-            export.AOT_InitailRCAgent()
             Assert.False(export.AOT_RequestRCCode(1, 1, False, 2, False, 1, "", code, text))
             Assert.Equal("POS is not logged in", text)
             Assert.False(export.AOT_RequestRCCode(9, 1, False, 2, False, 1, "", code, text))
@@ -98,10 +102,8 @@ Public Class AotTests
     <Fact>
     Public Sub StockOnlyReceiptIsSkippedOnlyWhenTheShopSaysSo()
         Using db As TestDatabase = NewShop(0)
-            Dim export As New POSExportDataToOtherSystem.POSExportDataToOtherSystem(db.DBUtil, db.Conn)
+            Dim export As POSExportDataToOtherSystem.POSExportDataToOtherSystem = Started(db, True)
             Dim code As String = "x", text As String = ""
-            export.AOT_InitailRCAgent()
-            export.AOT_SendLogIn(text)
             Assert.True(export.AOT_RequestRCCode(1, 1, False, 2, True, 1, "", code, text))
             Assert.Equal("", code)
             Assert.Equal("0", Scalar(db, "SELECT COUNT(*) FROM ExportSaleToAOT_SendDataLog WHERE SendDataType = 2"))
@@ -114,18 +116,14 @@ Public Class AotTests
     <Fact>
     Public Sub ConfirmSendsOnlyAStoredCodeAndOnlyThisAgentsCodesPass()
         Using db As TestDatabase = NewShop(1)
-            Dim export As New POSExportDataToOtherSystem.POSExportDataToOtherSystem(db.DBUtil, db.Conn)
+            Dim export As POSExportDataToOtherSystem.POSExportDataToOtherSystem = Started(db, True)
             Dim code As String = "", text As String = ""
-            export.AOT_InitailRCAgent()
-            export.AOT_SendLogIn(text)
             Assert.True(export.AOT_ConfirmRCCode(1, 1, 2, text))
             Assert.Equal("0", Scalar(db, "SELECT COUNT(*) FROM ExportSaleToAOT_SendDataLog WHERE SendDataType = 3"))
             export.AOT_RequestRCCode(1, 1, False, 2, False, 1, "", code, text)
             Assert.True(export.AOT_ConfirmRCCode(1, 1, 2, text))
             Assert.Equal("1 " & code, Scalar(db, "SELECT CONCAT(Status, ' ', RCCode) FROM ExportSaleToAOT_SendDataLog WHERE SendDataType = 3"))
-            Dim otherPOS As New POSExportDataToOtherSystem.POSExportDataToOtherSystem(db.DBUtil, db.Conn)
-            otherPOS.AOT_InitailRCAgent()
-            Assert.False(otherPOS.AOT_ConfirmRCCode(1, 1, 2, text))
+            Assert.False(Started(db, True).AOT_ConfirmRCCode(1, 1, 2, text))
         End Using
     End Sub
 
