@@ -89,15 +89,6 @@ CREATE TABLE OrderTransaction (
   KEY ix_ot_saledate_shop (SaleDate, ShopID)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
-CREATE TABLE OrderTransactionFront (                     -- read by the BuzzeBee stand-in (isFrontTable)
-  TransactionID INT  NOT NULL,
-  ComputerID    INT  NOT NULL,
-  ShopID        INT  NOT NULL,
-  SaleDate      DATE NOT NULL,
-  MemberID      INT  NOT NULL DEFAULT 0,
-  PRIMARY KEY (TransactionID, ComputerID)
-) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
-
 CREATE TABLE OrderDetail (
   TransactionID       INT           NOT NULL,
   ComputerID          INT           NOT NULL,
@@ -146,6 +137,7 @@ CREATE TABLE PayDetail (
   CreditCardNo  VARCHAR(50)   NOT NULL DEFAULT '',
   IsFromEDC     TINYINT       NOT NULL DEFAULT 0,
   ChequeNumber  VARCHAR(50)   NULL,
+  CreditCardType INT          NOT NULL DEFAULT 0,         -- -> CreditCardType.CCTypeID (POSCalculateDataForExport)
   PRIMARY KEY (TransactionID, ComputerID, PayDetailID)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
@@ -153,10 +145,18 @@ CREATE TABLE PayDetailFront (
   TransactionID INT         NOT NULL,
   ComputerID    INT         NOT NULL,
   PayDetailID   INT         NOT NULL,
+  PayTypeID     INT           NOT NULL DEFAULT 0,         -- PayTypeID, Amount, CreditCardType: POSCalculateDataForExport
+  Amount        DECIMAL(18,4) NOT NULL DEFAULT 0,
+  CreditCardType INT          NOT NULL DEFAULT 0,
   ChequeNumber  VARCHAR(50) NULL,
-  Amount        DECIMAL(18,4) NOT NULL DEFAULT 0,       -- read by the BuzzeBee stand-in
   PRIMARY KEY (TransactionID, ComputerID, PayDetailID)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- The front program's tables of sales not yet moved to the ones above, of the same shape; read by
+-- POSCalculateDataForExport and the BuzzeBee stand-in when isFrontTable.
+CREATE TABLE OrderTransactionFront LIKE OrderTransaction;
+CREATE TABLE OrderDetailFront LIKE OrderDetail;
+CREATE TABLE OrderDiscountDetailFront LIKE OrderDiscountDetail;
 
 CREATE TABLE CreditCardType (
   CCTypeID       INT          NOT NULL,
