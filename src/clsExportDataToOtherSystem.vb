@@ -26,6 +26,7 @@ Public Class POSExportDataToOtherSystem
             Case 1, 2, 3, 4
                 Dim frmExport As New frmExportSaleToAirport(Me.clsVariable)
                 frmExport.ShowDialog()
+                frmExport.Dispose()
 
             Case 5
                 Dim frmExport As New frmExportSaleToTELRETRO(Me.clsVariable)
