@@ -30,6 +30,7 @@ Public Class POSExportDataToOtherSystem
             Case 5
                 Dim frmExport As New frmExportSaleToTELRETRO(Me.clsVariable)
                 frmExport.ShowDialog()
+                frmExport.Dispose()
 
             Case 6, 7
                 Dim frmExport As New frmExportSaleToInventoryOnCloud(Me.clsVariable)

@@ -1,5 +1,6 @@
 ' Stands for XPTable.dll, a third-party grid control (not to be had): a plain control that draws
-' its column headers and rows, and raises CellButtonClicked when a cell of a ButtonColumn is clicked.
+' its column headers and rows (with a vertical scroll bar when they don't fit), and raises
+' CellButtonClicked when a cell of a ButtonColumn is clicked.
 Namespace XPTable.Editors
     Public Enum EditStartAction
         DoubleClick = 0
@@ -124,10 +125,28 @@ Namespace XPTable.Models
         Public Property HeaderStyle As ColumnHeaderStyle
         Public Property NoItemsText As String
         Public Event CellButtonClicked As XPTable.Events.CellButtonEventHandler
+        Private ReadOnly vScroll As New VScrollBar With {.Dock = DockStyle.Right, .Visible = False}
 
         Public Sub New()
             SetStyle(ControlStyles.ResizeRedraw Or ControlStyles.OptimizedDoubleBuffer, True)
             BackColor = Color.White
+            Controls.Add(vScroll)
+            AddHandler vScroll.ValueChanged, Sub() Invalidate()
+        End Sub
+
+        ''' <summary>Index of the first row drawn: the scroll position, or 0 when all rows fit.</summary>
+        Private Function FirstRow() As Integer
+            Dim fitting As Integer = Math.Max(1, (ClientSize.Height - ColumnModel.HeaderHeight) \ TableModel.RowHeight)
+            vScroll.Maximum = Math.Max(0, TableModel.Rows.Count - 1)
+            vScroll.LargeChange = fitting
+            vScroll.Visible = TableModel.Rows.Count > fitting
+            If Not vScroll.Visible Then vScroll.Value = 0
+            Return Math.Min(vScroll.Value, Math.Max(0, TableModel.Rows.Count - fitting))
+        End Function
+
+        Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
+            MyBase.OnMouseWheel(e)
+            If vScroll.Visible Then vScroll.Value = Math.Max(0, Math.Min(vScroll.Maximum - vScroll.LargeChange + 1, vScroll.Value - Math.Sign(e.Delta) * 3))
         End Sub
 
         Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
@@ -152,17 +171,19 @@ Namespace XPTable.Models
                 Dim headerCell As New Rectangle(ColumnLeft(c), 0, ColumnModel.Columns(c).Width, headerHeight)
                 e.Graphics.FillRectangle(SystemBrushes.Control, headerCell)
                 e.Graphics.DrawRectangle(SystemPens.ControlDark, headerCell)
-                TextRenderer.DrawText(e.Graphics, ColumnModel.Columns(c).Text, If(HeaderFont, Font), headerCell, SystemColors.ControlText, TextFormatFlags.VerticalCenter)
+                TextRenderer.DrawText(e.Graphics, ColumnModel.Columns(c).Text, If(HeaderFont, Font), headerCell, SystemColors.ControlText, TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine Or TextFormatFlags.EndEllipsis)
             Next
             If TableModel Is Nothing Then Exit Sub
-            For r As Integer = 0 To TableModel.Rows.Count - 1
-                Dim top As Integer = headerHeight + r * TableModel.RowHeight
+            Dim first As Integer = FirstRow()
+            For r As Integer = first To TableModel.Rows.Count - 1
+                Dim top As Integer = headerHeight + (r - first) * TableModel.RowHeight
                 For c As Integer = 0 To Math.Min(ColumnModel.Columns.Count, TableModel.Rows(r).Cells.Count) - 1
                     Dim area As New Rectangle(ColumnLeft(c), top, ColumnModel.Columns(c).Width, TableModel.RowHeight)
                     If TypeOf ColumnModel.Columns(c) Is ButtonColumn Then
                         ButtonRenderer.DrawButton(e.Graphics, area, TableModel.Rows(r).Cells(c).Text, Font, False, VisualStyles.PushButtonState.Normal)
                     Else
-                        TextRenderer.DrawText(e.Graphics, TableModel.Rows(r).Cells(c).Text, Font, area, ForeColor, TextFormatFlags.VerticalCenter)
+                        TextRenderer.DrawText(e.Graphics, TableModel.Rows(r).Cells(c).Text, Font, area, ForeColor, TextFormatFlags.VerticalCenter Or _
+                                              If(ColumnModel.Columns(c).Alignment = ColumnAlignment.Center, TextFormatFlags.HorizontalCenter, TextFormatFlags.Left))
                     End If
                     If GridLines <> GridLines.None Then e.Graphics.DrawRectangle(SystemPens.ControlLight, area)
                 Next
@@ -171,8 +192,9 @@ Namespace XPTable.Models
 
         Protected Overrides Sub OnMouseClick(ByVal e As MouseEventArgs)
             MyBase.OnMouseClick(e)
+            Focus()
             If ColumnModel Is Nothing OrElse TableModel Is Nothing OrElse e.Y < ColumnModel.HeaderHeight Then Exit Sub
-            Dim r As Integer = (e.Y - ColumnModel.HeaderHeight) \ TableModel.RowHeight
+            Dim r As Integer = FirstRow() + (e.Y - ColumnModel.HeaderHeight) \ TableModel.RowHeight
             For c As Integer = 0 To ColumnModel.Columns.Count - 1
                 If e.X >= ColumnLeft(c) AndAlso e.X < ColumnLeft(c + 1) AndAlso r < TableModel.Rows.Count _
                         AndAlso c < TableModel.Rows(r).Cells.Count AndAlso TypeOf ColumnModel.Columns(c) Is ButtonColumn Then
