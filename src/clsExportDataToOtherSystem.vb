@@ -36,6 +36,7 @@ Public Class POSExportDataToOtherSystem
             Case 6, 7
                 Dim frmExport As New frmExportSaleToInventoryOnCloud(Me.clsVariable)
                 frmExport.ShowDialog()
+                frmExport.Dispose()
 
         End Select
     End Sub
