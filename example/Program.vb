@@ -46,7 +46,7 @@ Module Program
         clsUtilData.POSComputerProperty = Rows(conn, "SELECT * FROM ComputerName WHERE ComputerID = @id", clsUtilData.POSComputerID).Rows(0)
         clsUtilData.POSProgramPropertyList = Rows(conn, "SELECT PropertyID, PropertyValue, PropertyTextValue FROM ProgramPropertyValue WHERE ProgramTypeID = 1 AND KeyID = @id", clsUtilData.POSShopID)
         clsUtilData.dtPOSPayType = Rows(conn, "SELECT TypeID AS PayTypeID FROM PayType ORDER BY TypeID", 0)
-        Dim staff As DataRow = Rows(conn, "SELECT * FROM Staffs WHERE StaffID = @id", CInt(args(2))).Rows(0)
+        Dim staff As DataRow = POSDBSQLFront.POSMemberStaff.GetStaffDetail(dbUtil, conn, CInt(args(2))).Rows(0)
         clsUtilData.POSStaffData.iStaffID = staff("StaffID")
         clsUtilData.POSStaffData.szStaffCode = staff("StaffCode")
         clsUtilData.POSStaffData.iStaffRoleID = staff("StaffRoleID")

@@ -83,27 +83,5 @@ Namespace POSCalculateDataForExport
                     Return {value, value, 0D}
             End Select
         End Function
-
-        Private Shared Function Command(ByVal conn As MySqlConnection, ByVal sql As String, ByVal values As Object()) As MySqlCommand
-            Dim cmd As New MySqlCommand(sql, conn)
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            Return cmd
-        End Function
-
-        Private Shared Function Query(ByVal conn As MySqlConnection, ByVal sql As String, ByVal ParamArray values As Object()) As DataTable
-            Dim dt As New DataTable
-            Using adapter As New MySqlDataAdapter(Command(conn, sql, values))
-                adapter.Fill(dt)
-            End Using
-            Return dt
-        End Function
-
-        Private Shared Sub Execute(ByVal conn As MySqlConnection, ByVal sql As String, ByVal ParamArray values As Object())
-            Using cmd As MySqlCommand = Command(conn, sql, values)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Sub
     End Class
 End Namespace

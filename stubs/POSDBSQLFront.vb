@@ -10,33 +10,20 @@ Namespace POSDBSQLFront
         End Function
 
         Public Shared Function GetShopCode(ByVal dbUtil As CDBUtil, ByVal conn As MySqlConnection, ByVal shopID As Integer) As String
-            Using cmd As New MySqlCommand("SELECT ProductLevelCode FROM ProductLevel WHERE ProductLevelID = @shopID", conn)
-                cmd.Parameters.AddWithValue("@shopID", shopID)
-                Dim code As Object = cmd.ExecuteScalar()
-                If code Is Nothing OrElse IsDBNull(code) Then Return ""
-                Return CStr(code)
-            End Using
+            Dim dt As DataTable = Query(conn, "SELECT ProductLevelCode FROM ProductLevel WHERE ProductLevelID = @p0", shopID)
+            If dt.Rows.Count = 0 OrElse IsDBNull(dt.Rows(0)(0)) Then Return ""
+            Return CStr(dt.Rows(0)(0))
         End Function
 
         Public Shared Function IsTableExist(ByVal dbUtil As CDBUtil, ByVal conn As MySqlConnection, ByVal tableName As String) As Boolean
-            Using cmd As New MySqlCommand("SELECT COUNT(*) FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = @tableName", conn)
-                cmd.Parameters.AddWithValue("@tableName", tableName)
-                Return CLng(cmd.ExecuteScalar()) > 0
-            End Using
+            Return Query(conn, "SELECT TABLE_NAME FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = @p0", tableName).Rows.Count > 0
         End Function
     End Class
 
     Public Class POSMemberStaff
         ''' <summary>The Staffs row of the staff (no row when unknown).</summary>
         Public Shared Function GetStaffDetail(ByVal dbUtil As CDBUtil, ByVal conn As MySqlConnection, ByVal staffID As Integer) As DataTable
-            Dim dt As New DataTable
-            Using cmd As New MySqlCommand("SELECT * FROM Staffs WHERE StaffID = @staffID", conn)
-                cmd.Parameters.AddWithValue("@staffID", staffID)
-                Using adapter As New MySqlDataAdapter(cmd)
-                    adapter.Fill(dt)
-                End Using
-            End Using
-            Return dt
+            Return Query(conn, "SELECT * FROM Staffs WHERE StaffID = @p0", staffID)
         End Function
     End Class
 End Namespace

@@ -51,29 +51,16 @@ Namespace POSExportDataToTRCloud
             _fileName = Path.Combine(startupPath, "Outbox", serviceName & ".txt")
             _recordSql = "SELECT ot.TransactionID, ot.ComputerID, ot.ShopID, ot.SaleDate, " & columns & ", " & _
                          "(SELECT COALESCE(SUM(pd.Amount), 0) FROM " & payTable & " pd WHERE pd.TransactionID = ot.TransactionID AND pd.ComputerID = ot.ComputerID) AS PayAmount " & _
-                         "FROM " & transTable & " ot WHERE ot.TransactionID = @transID AND ot.ComputerID = @comID" & condition
+                         "FROM " & transTable & " ot WHERE ot.TransactionID = @p0 AND ot.ComputerID = @p1" & condition
             ' Unsent data is looked for in the main tables only: paid transactions (status 2).
-            _listSql = "SELECT ot.TransactionID, ot.ComputerID FROM OrderTransaction ot WHERE ot.ShopID = @shopID " & _
-                       "AND ot.SaleDate BETWEEN @startDate AND @endDate AND ot.TransactionStatusID = 2" & condition & _
+            _listSql = "SELECT ot.TransactionID, ot.ComputerID FROM OrderTransaction ot WHERE ot.ShopID = @p0 " & _
+                       "AND ot.SaleDate BETWEEN @p1 AND @p2 AND ot.TransactionStatusID = 2" & condition & _
                        " ORDER BY ot.SaleDate, ot.ComputerID, ot.TransactionID"
             _saleText = saleText
         End Sub
 
-        Private Function Rows(ByVal sql As String, ByVal ParamArray nameValues() As Object) As DataTable
-            Dim dt As New DataTable
-            Using cmd As New MySqlCommand(sql, _conn)
-                For i As Integer = 0 To nameValues.Length - 1 Step 2
-                    cmd.Parameters.AddWithValue(nameValues(i), nameValues(i + 1))
-                Next
-                Using adapter As New MySqlDataAdapter(cmd)
-                    adapter.Fill(dt)
-                End Using
-            End Using
-            Return dt
-        End Function
-
         Friend Function SendOne(ByVal transID As Integer, ByVal transComID As Integer, ByRef resultText As String) As Boolean
-            Dim dt As DataTable = Rows(_recordSql, "@transID", transID, "@comID", transComID)
+            Dim dt As DataTable = Query(_conn, _recordSql, transID, transComID)
             If dt.Rows.Count = 0 Then
                 resultText = _saleText & " of transaction " & transID & "/" & transComID & " not found."
                 Return False
@@ -107,7 +94,7 @@ Namespace POSExportDataToTRCloud
             Dim allWent As Boolean = True
             Dim sentCount As Integer = 0
             resultText = ""
-            For Each row As DataRow In Rows(_listSql, "@shopID", shopID, "@startDate", startDate.Date, "@endDate", endDate.Date).Rows
+            For Each row As DataRow In Query(_conn, _listSql, shopID, startDate.Date, endDate.Date).Rows
                 If Not sent.Contains(row("TransactionID") & "|" & row("ComputerID")) Then
                     Dim oneText As String = ""
                     If SendOne(row("TransactionID"), row("ComputerID"), oneText) Then
