@@ -96,6 +96,7 @@ Friend Class frmExportSaleToTELRETRO
     Private Sub xcmdSetConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xcmdSetConfig.Click
         Dim frmSetMapping As New frmTELRETROMappingShopSetting(clsVariable)
         frmSetMapping.ShowDialog()
+        frmSetMapping.Dispose()
         Return
     End Sub
 End Class

@@ -97,6 +97,7 @@ Friend Class frmTELRETROListMappingPayment
         clsEditPayment.ShowDialog()
         ' On cancel, neither the data nor the table is changed.
         If clsEditPayment.ClickCancel = True Then
+            clsEditPayment.Dispose()
             Exit Sub
         End If
 
@@ -105,6 +106,7 @@ Friend Class frmTELRETROListMappingPayment
 
         'Update text of table
         Me.xptDisplayMappingPayment.TableModel.Rows(editIndex).Cells(POSITION_RBSCPAYMENTCODE).Text = clsEditPayment.TELRETROPaymentCode
+        clsEditPayment.Dispose()
 
     End Sub
 

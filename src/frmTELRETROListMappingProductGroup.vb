@@ -85,12 +85,16 @@ Friend Class frmTELRETROListMappingProductGroup
         clsEditMappingProductGroup.ShowDialog()
 
         ' A cancelled edit changes neither the DataTable nor the grid.
-        If clsEditMappingProductGroup.ClickCancel = True Then Exit Sub
+        If clsEditMappingProductGroup.ClickCancel = True Then
+            clsEditMappingProductGroup.Dispose()
+            Exit Sub
+        End If
 
         dtProductGroupData.Rows(editIndex)("TELRETROProductGroupCode") = clsEditMappingProductGroup.TELRETROProductGroupCode
         ' The table row index equals the DataTable row index only because the rows are cleared and
         ' added in the same order as the DataTable.
         xptDisplayMappingProductGroup.TableModel.Rows(editIndex).Cells(POSITION_RBSCCODE).Text = clsEditMappingProductGroup.TELRETROProductGroupCode
+        clsEditMappingProductGroup.Dispose()
 
     End Sub
 

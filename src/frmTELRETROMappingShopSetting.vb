@@ -74,12 +74,14 @@ Friend Class frmTELRETROMappingShopSetting
         ' The list is modal, so this form waits until it closes.
         Dim frmListMappingProductGroup As New frmTELRETROListMappingProductGroup(clsVariable)
         frmListMappingProductGroup.ShowDialog()
+        frmListMappingProductGroup.Dispose()
     End Sub
 
     Private Sub xcmdMappingPayment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xcmdMappingPayment.Click
 
         Dim frmMappingPayment As New frmTELRETROListMappingPayment(clsVariable)
         frmMappingPayment.ShowDialog()
+        frmMappingPayment.Dispose()
 
     End Sub
 
