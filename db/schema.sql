@@ -141,22 +141,12 @@ CREATE TABLE PayDetail (
   PRIMARY KEY (TransactionID, ComputerID, PayDetailID)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
-CREATE TABLE PayDetailFront (
-  TransactionID INT         NOT NULL,
-  ComputerID    INT         NOT NULL,
-  PayDetailID   INT         NOT NULL,
-  PayTypeID     INT           NOT NULL DEFAULT 0,         -- PayTypeID, Amount, CreditCardType: POSCalculateDataForExport
-  Amount        DECIMAL(18,4) NOT NULL DEFAULT 0,
-  CreditCardType INT          NOT NULL DEFAULT 0,
-  ChequeNumber  VARCHAR(50) NULL,
-  PRIMARY KEY (TransactionID, ComputerID, PayDetailID)
-) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
-
 -- The front program's tables of sales not yet moved to the ones above, of the same shape; read by
 -- POSCalculateDataForExport and the BuzzeBee stand-in when isFrontTable.
 CREATE TABLE OrderTransactionFront LIKE OrderTransaction;
 CREATE TABLE OrderDetailFront LIKE OrderDetail;
 CREATE TABLE OrderDiscountDetailFront LIKE OrderDiscountDetail;
+CREATE TABLE PayDetailFront LIKE PayDetail;
 
 CREATE TABLE CreditCardType (
   CCTypeID       INT          NOT NULL,

@@ -8,12 +8,10 @@ Imports POSMySQL.POSControl
 
 Namespace POSExportDataToTRCloud
     Public Class POSExportDataToTRCloud
-        Private _dbUtil As CDBUtil
         Private _conn As MySqlConnection
         Private _startupPath As String
 
         Public Sub New(ByVal dbUtil As CDBUtil, ByVal conn As MySqlConnection, ByVal startupPath As String)
-            _dbUtil = dbUtil
             _conn = conn
             _startupPath = startupPath
         End Sub

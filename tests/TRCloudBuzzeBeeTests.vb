@@ -18,7 +18,7 @@ Public Class TRCloudBuzzeBeeTests
                    "(1, 1, 2, '2026-12-15', 8, 1, 2, 0), (2, 1, 2, '2026-12-15', 8, 2, 2, 501), (3, 1, 2, '2026-12-15', 8, 3, 2, 0), " & _
                    "(5, 1, 2, '2026-12-15', 8, 5, 5, 503), (6, 1, 2, '2026-12-14', 8, 6, 2, 504);" & _
                    "INSERT INTO PayDetail (TransactionID, ComputerID, PayDetailID, PayTypeID, Amount) VALUES (1, 1, 1, 1, 100), (2, 1, 1, 1, 250), (2, 1, 2, 2, 50);" & _
-                   "INSERT INTO OrderTransactionFront (TransactionID, ComputerID, ShopID, SaleDate, DocType, TransactionStatusID, MemberID) VALUES (7, 1, 2, '2026-12-15', 8, 2, 507); INSERT INTO PayDetailFront (TransactionID, ComputerID, PayDetailID, Amount) VALUES (7, 1, 1, 120)")
+                   "INSERT INTO OrderTransactionFront (TransactionID, ComputerID, ShopID, SaleDate, DocType, TransactionStatusID, MemberID) VALUES (7, 1, 2, '2026-12-15', 8, 2, 507); INSERT INTO PayDetailFront (TransactionID, ComputerID, PayDetailID, PayTypeID, Amount) VALUES (7, 1, 1, 1, 120)")
         For Each service As String In {"TRCloud", "BuzzeBee"}
             File.Delete(OutboxFile(service))
         Next
