@@ -10,7 +10,7 @@ Module ExportDataUtilModule
         Dim fs As System.IO.FileStream
 
         Dim rFile As String
-        Dim objWriter As System.IO.StreamWriter
+        Dim objWriter As System.IO.StreamWriter = Nothing
         Dim ex As Exception
 
         Dim strFilePath As String = System.Windows.Forms.Application.StartupPath & System.IO.Path.DirectorySeparatorChar & "Log"
@@ -39,9 +39,22 @@ Module ExportDataUtilModule
         Catch ex
             ' Only open or write failures return False. Directory creation sits outside Try and
             ' throws.
+            CloseWriterAfterFailure(objWriter)
             Return False
         End Try
         Return True
     End Function
+
+    ''' <summary>
+    ''' Closes the writer of a failed export, and with it its file. A second failure while it flushes
+    ''' is dropped, since the first one is the one reported.
+    ''' </summary>
+    Friend Sub CloseWriterAfterFailure(ByVal writer As System.IO.StreamWriter)
+        If writer Is Nothing Then Return
+        Try
+            writer.Close()
+        Catch ex As Exception
+        End Try
+    End Sub
 
 End Module

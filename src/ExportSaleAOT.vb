@@ -407,7 +407,7 @@ Module ExportSaleAOT
             End If
             receiptData.rdId = clsUtilData.POSComputerProperty("RegistrationNumber")
             receiptData.salesId = ""
-            receiptData.cashierId = ""
+            receiptData.cashierId = loginStaffCode
             receiptData.taxInvoice = dtTransactionDetail.Rows(0)("ReceiptNo")
             Dim forTransactionStatus As Integer
             ' Status 5 is a void. The sign -1 makes every amount, item and payment below negative.

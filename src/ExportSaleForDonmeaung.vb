@@ -34,7 +34,7 @@ Class ExportSaleForDonmeaung
             FilterData &= " AND a.DocType=8"
             Dim FilterShopForPayment As String = ""
             Dim FilterShopForVoid As String = ""
-            If ShopID > 0 Then
+            If FilterShop <> "" Then
                 FilterData &= " AND a.ShopID IN (" & FilterShop & ")"
                 FilterShopForPayment &= " AND ShopID IN (" & FilterShop & ")"
                 FilterShopForVoid &= " AND a.ShopID IN (" & FilterShop & ")"
@@ -149,14 +149,14 @@ Class ExportSaleForDonmeaung
             strData = strData.Append("TITLE=OTHERPOS2CPOS" & Newline)
             strData = strData.Append("CREATE=" & Now.ToString("yyyy-MM-dd HH:mm:ss", InvC) & Newline)
             strData = strData.Append("FROM=" & SaleDate.ToString("yyyy-MM-dd", InvC) & Newline)
-            strData = strData.Append("TO=" & SaleDate.ToString("yyyy-MM-dd", InvC) & Newline)
+            strData = strData.Append("TO=" & Trim(Replace(Replace(Replace(Replace(EndDate, "{", ""), "}", ""), "'", ""), "d", "")) & Newline)
             strData = strData.Append("[SHOP]" & Newline)
             strData = strData.Append(BranchNumber & ItemSplit & dtData.Rows(0)("ProductLevelName") & ItemSplit & IDN_ID & Newline)
             strData = strData.Append("[BRANCH]" & Newline)
             strData = strData.Append(ProductionCode & ItemSplit & "1" & ItemSplit & dtData.Rows(0)("ProductLevelName") & ItemSplit & ComID & Newline)
 
             For j As Integer = 0 To dtData.Rows.Count - 1
-                If LastSessionID <> dtData.Rows(j)("SessionID") And LastCloseComputerID <> dtData.Rows(j)("CloseComputerID") Then
+                If LastSessionID <> dtData.Rows(j)("SessionID") Or LastCloseComputerID <> dtData.Rows(j)("CloseComputerID") Then
                     CounterNo = CounterNo + 1
                 End If
                 Dim tmpCounter As String = ""

@@ -72,7 +72,7 @@ Friend Class ExportSaleForGardeVex
             whereOtherReceipt = ""
             whereOtherReceiptType = ""
 
-            If ShopID > 0 Then
+            If strWhereShop <> "" Then
                 strWhere = strWhere & " AND a.ShopID IN (" & strWhereShop & ")"
                 whereOtherReceipt = whereOtherReceipt & " AND ShopID IN (" & strWhereShop & ")"
                 whereOtherReceiptType = whereOtherReceiptType & " AND a.ShopID IN (" & strWhereShop & ")"
@@ -216,7 +216,7 @@ Friend Class ExportSaleForGardeVex
             strResult.Append("[SALESHEADER]" & vbCrLf)
             For k As Integer = 0 To objRec.Rows.Count - 1
 
-                If (SessionID <> objRec.Rows(k).Item("SessionID")) And (CloseComputerID <> objRec.Rows(k).Item("CloseComputerID")) Then
+                If (SessionID <> objRec.Rows(k).Item("SessionID")) Or (CloseComputerID <> objRec.Rows(k).Item("CloseComputerID")) Then
                     RowNo = RowNo + 1
                 End If
                 If Len(RowNo.ToString) = 1 Then
@@ -593,7 +593,7 @@ Friend Class ExportSaleForGardeVex
                     TotalVAT = 0
                     TotalPirce = objRec.Rows(k).Item("SalePrice") + TotalVAT
 
-                    DiscountVal = (objRec.Rows(k).Item("TotalRetailPrice") - objRec.Rows(k).Item("SalePrice")) / objRec.Rows(k).Item("Amount")
+                    DiscountVal = objRec.Rows(k).Item("TotalRetailPrice") - objRec.Rows(k).Item("SalePrice")
                     DiscountValVAT = (DiscountVal * 100) / (100 + objRec.Rows(k).Item("VATPercent"))
 
                     ' For Void

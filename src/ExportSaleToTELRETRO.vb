@@ -60,6 +60,7 @@ Module ExportSaleToTELRETRO
                                      Now.ToString("ddMMyyyy_HHmmssff", Globalization.CultureInfo.InvariantCulture) & ".txt"
 
         WriteTextToExportTELRETROLogFile("Export File Name : " & textFileName)
+        Dim file As IO.StreamWriter = Nothing
         Try
             Dim dtExportDataForPayment As DataTable
             Dim dtMappingProductGroupForVATServiceCharge As DataTable, dtMappingShop As DataTable
@@ -72,7 +73,7 @@ Module ExportSaleToTELRETRO
 
             textFileName = exportTextFileFolder & textFileName
             Dim filestr As New IO.FileStream(textFileName, IO.FileMode.Append, IO.FileAccess.Write, IO.FileShare.Write)
-            Dim file As New IO.StreamWriter(filestr)
+            file = New IO.StreamWriter(filestr)
 
             ProcessName = "Write Data To Text File"
             ' With no payment rows the file is still created but left empty. No detail or total
@@ -292,6 +293,7 @@ Module ExportSaleToTELRETRO
         Catch ex As Exception
             ' ProcessName is set before each stage, so the message and the log name the step that
             ' failed.
+            CloseWriterAfterFailure(file)
             resultText = ProcessName & " : " & ex.Message
             WriteTextToExportTELRETROLogFile(resultText)
             POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(resultText, "Export Data Failed", MessageBoxIcon.Information)
@@ -499,6 +501,7 @@ Module ExportSaleToTELRETRO
         Dim textFileName As String = "ExportSale_" & FrontUtil.clsUtilData.POSShopProperty("ProductLevelCode") & _
                                      Now.ToString("ddMMyyyy_HHmmssff", Globalization.CultureInfo.InvariantCulture) & ".txt"
         WriteTextToExportTELRETROLogFile("Export File Name : " & textFileName)
+        Dim file As IO.StreamWriter = Nothing
         Try
             Dim dtExportData As DataTable
             Dim dtMappingProductGroup As DataTable, dtMappingShop As DataTable
@@ -508,7 +511,7 @@ Module ExportSaleToTELRETRO
 
             textFileName = exportTextFileFolder & textFileName
             Dim filestr As New IO.FileStream(textFileName, IO.FileMode.Append, IO.FileAccess.Write, IO.FileShare.Write)
-            Dim file As New IO.StreamWriter(filestr)
+            file = New IO.StreamWriter(filestr)
 
             ProcessName = "Write Data To Text File"
             If dtExportData.Rows.Count > 0 Then
@@ -679,6 +682,7 @@ Module ExportSaleToTELRETRO
             resultText = ""
             Return True
         Catch ex As Exception
+            CloseWriterAfterFailure(file)
             resultText = ProcessName & " : " & ex.Message
             WriteTextToExportTELRETROLogFile(resultText)
             POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(resultText, "Export Data Failed", MessageBoxIcon.Information)

@@ -51,6 +51,7 @@ Partial Friend Class frmExportSaleToAirport
     End Sub
 
     Private Sub xcmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xcmdCancel.Click
+        _clickCancel = True
         Me.Close()
     End Sub
 
@@ -70,7 +71,10 @@ Partial Friend Class frmExportSaleToAirport
             Case 2, 4
                 If exportFolder <> "" Then
                     If Not Directory.Exists(exportFolder) Then
-                        System.IO.Directory.CreateDirectory(exportFolder)
+                        Try
+                            System.IO.Directory.CreateDirectory(exportFolder)
+                        Catch ex As Exception
+                        End Try
                     End If
                     If Not Directory.Exists(exportFolder) Then
                         exportFolder = ""
@@ -103,7 +107,7 @@ Partial Friend Class frmExportSaleToAirport
                 End If
         End Select
 
-        If Not (Mid(exportFolder, Len(exportFolder) - 1) = System.IO.Path.DirectorySeparatorChar) Then
+        If Not (Mid(exportFolder, Len(exportFolder)) = System.IO.Path.DirectorySeparatorChar) Then
             exportFolder = exportFolder & System.IO.Path.DirectorySeparatorChar
         End If
 

@@ -70,7 +70,7 @@ Public Class POSExportSaleStockMaterial
 
     ''' <summary>
     ''' Product counterpart of ListSaleStockMaterialData. It attaches each sold product row, with
-    ''' its sale mode and summed amount, to a shop/date entry keyed by SaleDate.
+    ''' its sale mode and summed amount, to a shop/date/mapping-code entry keyed by SaleDate.
     ''' </summary>
     Private Shared Function ListSaleStockProductData(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection, ByVal shopID As Integer,
                                                           ByVal defaultDocumentMappingCode As String,
@@ -82,10 +82,11 @@ Public Class POSExportSaleStockMaterial
         Dim retList As New List(Of SaleStockProduct_Data)
         Dim saleStockProductData As New SaleStockProduct_Data
         For I = 0 To dt.Rows.Count - 1
-            If lastProductLevelID <> dt.Rows(I).Item("ProductLevelID") Or lastDate <> dt.Rows(I).Item("SaleDate") Then
+            If IsDBNull(dt.Rows(I).Item("MappingCode")) Then dt.Rows(I).Item("MappingCode") = ""
+            If dt.Rows(I).Item("MappingCode") = "" Then dt.Rows(I).Item("MappingCode") = defaultDocumentMappingCode
+            If lastProductLevelID <> dt.Rows(I).Item("ProductLevelID") Or lastDate <> dt.Rows(I).Item("SaleDate") Or _
+               saleStockProductData.DocumentTypeMappingCode <> dt.Rows(I).Item("MappingCode") Then
                 If IsDBNull(dt.Rows(I).Item("ProductLevelCode")) Then dt.Rows(I).Item("ProductLevelCode") = ""
-                If IsDBNull(dt.Rows(I).Item("MappingCode")) Then dt.Rows(I).Item("MappingCode") = ""
-                If dt.Rows(I).Item("MappingCode") = "" Then dt.Rows(I).Item("MappingCode") = defaultDocumentMappingCode
                 saleStockProductData = New SaleStockProduct_Data
                 saleStockProductData.ShopID = CInt(dt.Rows(I).Item("ProductLevelID"))
                 saleStockProductData.ShopCode = CStr(dt.Rows(I).Item("ProductLevelCode"))
@@ -98,6 +99,8 @@ Public Class POSExportSaleStockMaterial
                                                                             CStr(dt.Rows(I).Item("ProductCode")),
                                                                             CStr(dt.Rows(I).Item("ProductName")),
                                                                             CDec(dt.Rows(I).Item("ProductAmount"))))
+            lastProductLevelID = CInt(dt.Rows(I).Item("ProductLevelID"))
+            lastDate = CDate(dt.Rows(I).Item("SaleDate"))
         Next
         Return retList
     End Function
@@ -117,6 +120,7 @@ Public Class POSExportSaleStockMaterial
         ' came from.
         Dim readMsg As String = "Start Write Data"
         WriteTextToExportLogFile(SALESTOCK_EXPORTLOGFOLDER, SALESTOCK_EXPORTLOGFILE, "SaleStock Material Export File Name : " & exportTextFileName)
+        Dim sw As IO.StreamWriter = Nothing
         Try
             readMsg = "Get SaleStock Material Data"
 
@@ -131,7 +135,7 @@ Public Class POSExportSaleStockMaterial
             ' same file name therefore extends that file and writes a second header if headers are
             ' enabled.
             Dim fs As IO.FileStream = New IO.FileStream(fileText, IO.FileMode.Append, IO.FileAccess.Write, IO.FileShare.Write)
-            Dim sw As IO.StreamWriter = New IO.StreamWriter(fs)
+            sw = New IO.StreamWriter(fs)
             readMsg = "Write Data To Text File"
 
             ' The header is written only when the setting is exactly 1; any other value omits it.
@@ -150,9 +154,9 @@ Public Class POSExportSaleStockMaterial
                     ' The invariant culture keeps separators and month names the same whatever the
                     ' machine's regional settings are.
                     strDate = saleStockMaterialData.StockDate.ToString(saleStockConfig.StringFormat_Date, ciUS)
-                    ' Format follows the current culture, unlike the date. For example, 1234.5
-                    ' with "0.00" gives "1234.50" under a dot-decimal culture.
-                    recAmount = Format(stockMaterial.Amount, saleStockConfig.StringFormat_Qty)
+                    ' The amount uses the invariant culture too, so a decimal comma can never be
+                    ' taken for a "," delimiter. For example, 1234.5 with "0.00" gives "1234.50".
+                    recAmount = stockMaterial.Amount.ToString(saleStockConfig.StringFormat_Qty, ciUS)
                     exportDataString = CreateStringForExportSaleMaterail(saleStockConfig.Delimeter, _
                                                                           strDate, saleStockConfig.BrandCode, _
                                                                               saleStockMaterialData.ShopCode, saleStockMaterialData.ShopName, _
@@ -171,6 +175,7 @@ Public Class POSExportSaleStockMaterial
             resultText = ""
             Return True
         Catch ex As Exception
+            CloseWriterAfterFailure(sw)
             resultText = readMsg & " : " & ex.Message
             WriteTextToExportLogFile(SALESTOCK_EXPORTLOGFOLDER, SALESTOCK_EXPORTLOGFILE, resultText)
             Return False
@@ -189,6 +194,7 @@ Public Class POSExportSaleStockMaterial
         Dim ciUS As CultureInfo = CultureInfo.InvariantCulture
         Dim readMsg As String = "Start Write Data"
         WriteTextToExportLogFile(SALESTOCK_EXPORTLOGFOLDER, SALESTOCK_EXPORTLOGFILE, "SaleStock Product Export File Name : " & exportTextFileName)
+        Dim sw As IO.StreamWriter = Nothing
         Try
             readMsg = "Get SaleStock Product Data"
 
@@ -200,7 +206,7 @@ Public Class POSExportSaleStockMaterial
             Dim fileText As String = exportTextFileFolder & exportTextFileName
 
             Dim fs As IO.FileStream = New IO.FileStream(fileText, IO.FileMode.Append, IO.FileAccess.Write, IO.FileShare.Write)
-            Dim sw As IO.StreamWriter = New IO.StreamWriter(fs)
+            sw = New IO.StreamWriter(fs)
             readMsg = "Write Data To Text File"
 
             If saleStockConfig.ExportIncludeHeaderColumn = 1 Then
@@ -214,7 +220,7 @@ Public Class POSExportSaleStockMaterial
             For Each saleStockProductData As SaleStockProduct_Data In saleStockProductDataList
                 For Each stockProduct As StockProduct_Data In saleStockProductData.StockProductList
                     strDate = saleStockProductData.StockDate.ToString(saleStockConfig.StringFormat_Date, ciUS)
-                    recAmount = Format(stockProduct.Amount, saleStockConfig.StringFormat_Qty)
+                    recAmount = stockProduct.Amount.ToString(saleStockConfig.StringFormat_Qty, ciUS)
                     ' SaleMode is an Integer and is converted to text implicitly for the string
                     ' parameter.
                     exportDataString = CreateStringForExportSaleProduct(saleStockConfig.Delimeter, _
@@ -234,6 +240,7 @@ Public Class POSExportSaleStockMaterial
             resultText = ""
             Return True
         Catch ex As Exception
+            CloseWriterAfterFailure(sw)
             resultText = readMsg & " : " & ex.Message
             WriteTextToExportLogFile(SALESTOCK_EXPORTLOGFOLDER, SALESTOCK_EXPORTLOGFILE, resultText)
             Return False
@@ -310,7 +317,7 @@ Public Class POSExportSaleStockMaterial
         End If
         ' File paths are later built by plain concatenation, so the folder must end with a
         ' separator.
-        If Mid(exportTextFileFolder, Len(exportTextFileFolder) - 1) <> IO.Path.DirectorySeparatorChar Then
+        If Mid(exportTextFileFolder, Len(exportTextFileFolder)) <> IO.Path.DirectorySeparatorChar Then
             exportTextFileFolder = exportTextFileFolder & IO.Path.DirectorySeparatorChar
         End If
         If Not IO.Directory.Exists(exportTextFileFolder) Then

@@ -75,7 +75,7 @@ Public Class POSExportDataToOtherSystem
         ' not share clsVariable.POSConn, which the calling thread keeps using.
         Dim clsDateData As New ExportDataToTRCloudDataUsingThread(Me.clsVariable.POSDBUtil, POSIPAddress, POSDBName, transID, transComID)
         Dim aThread As New Threading.Thread(AddressOf clsDateData.ThreadForExportTransactionSale_OneTransaction)
-        aThread.Name = "TR" & Format(Now, "ddMMyyyyHHMMss")
+        aThread.Name = "TR" & Format(Now, "ddMMyyyyHHmmss")
         ' A foreground thread keeps the process alive until the send finishes, so closing the
         ' program does not cut it off mid-export.
         aThread.IsBackground = False
@@ -96,7 +96,7 @@ Public Class POSExportDataToOtherSystem
     Public Sub BuzzeBee_ExportMemberSaleData_OneTransactionByThread(ByVal transID As Integer, ByVal transComID As Integer, ByVal isFrontTable As Boolean)
         Dim clsDateData As New ExportDataToBuzzeBeeDataUsingThread(Me.clsVariable.POSDBUtil, POSIPAddress, POSDBName, transID, transComID, isFrontTable)
         Dim aThread As New Threading.Thread(AddressOf clsDateData.ThreadForExportMemberSale_OneTransaction)
-        aThread.Name = "BuzzeBee" & Format(Now, "ddMMyyyyHHMMss")
+        aThread.Name = "BuzzeBee" & Format(Now, "ddMMyyyyHHmmss")
         ' Foreground for the same reason as the TRCloud thread.
         aThread.IsBackground = False
         aThread.Start()

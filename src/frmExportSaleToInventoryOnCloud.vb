@@ -61,6 +61,7 @@ Friend Class frmExportSaleToInventoryOnCloud
         Me.Text = GetLanguageText(74, 1, "Export ข้อมูลขายเป็น Text File - Inventory On Cloud")
     End Sub
     Private Sub xcmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xcmdCancel.Click
+        _clickCancel = True
         Me.Close()
     End Sub
     Private Sub xcmdExportData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xcmdExportData.Click

@@ -60,6 +60,7 @@ Friend Class frmExportSaleToTELRETRO
     End Sub
 
     Private Sub xcmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xcmdCancel.Click
+        _clickCancel = True
         Me.Close()
     End Sub
 

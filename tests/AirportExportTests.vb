@@ -33,10 +33,11 @@ Public Class AirportExportTests
 
     ''' <summary>The file text of one day and, when errNo is 0, its file name, from the exporter of
     ''' type 3-4 (Don Mueang) or 1-2 (GardeVex).</summary>
-    Private Shared Function Export(ByVal db As TestDatabase, ByVal donMueang As Boolean, ByVal saleDay As Date, ByRef errNo As Integer, ByRef fileName As String) As String
+    Private Shared Function Export(ByVal db As TestDatabase, ByVal donMueang As Boolean, ByVal saleDay As Date, ByRef errNo As Integer, ByRef fileName As String,
+                                   Optional ByVal shopID As Integer = TestDatabase.ShopID) As String
         Dim d As String = pRoMiSeUtil.pRoMiSeUtil.FormatDateForMySQL(saleDay)
-        If donMueang Then Return New ExportSaleForDonmeaung().ExportSaleData(db.DBUtil, db.Conn, errNo, fileName, 1, d, d, TestDatabase.ShopID, 1)
-        Return New ExportSaleForGardeVex().ExportSaleData(db.DBUtil, db.Conn, errNo, fileName, 1, d, d, TestDatabase.ShopID, 1)
+        If donMueang Then Return New ExportSaleForDonmeaung().ExportSaleData(db.DBUtil, db.Conn, errNo, fileName, 1, d, d, shopID, 1)
+        Return New ExportSaleForGardeVex().ExportSaleData(db.DBUtil, db.Conn, errNo, fileName, 1, d, d, shopID, 1)
     End Function
 
     Private Shared Function ExportLines(ByVal db As TestDatabase, ByVal donMueang As Boolean, ByRef fileName As String) As String()
@@ -146,6 +147,52 @@ Public Class AirportExportTests
             db.Execute("INSERT INTO ExportSaleToAirport_PaymentPromoCode VALUES (10, 'AP10')")
             lines = ExportLines(db, False, fileName)
             Assert.Contains("|200.00|AP10|0.00|", lines(2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShopZeroExportsTheAirportShopsOfProductLevelOnly()
+        Using db As New TestDatabase
+            AddSales(db, "B001|P0001")
+            db.Execute("INSERT INTO ProductLevel (ProductLevelID, ProductLevelName, Deleted) VALUES (3, 'Shop Two', 0), (5, 'Closed shop', 1);" & _
+                "INSERT INTO DocumentType (DocumentTypeID, ShopID, ComputerID, LangID, DocumentTypeHeader) VALUES (8, 3, 0, 1, 'RC'), (8, 5, 0, 1, 'RC');" & _
+                "INSERT INTO OrderTransaction (TransactionID, ComputerID, ShopID, SaleDate, DocType, CloseComputerID, SessionID, ReceiptYear, ReceiptMonth, ReceiptID," & _
+                " TransactionStatusID, PaidTime) VALUES (5, 1, 3, '2026-12-14', 8, 1, 1, 2026, 12, 5, 2, '2026-12-14 12:00:00'), (6, 1, 5, '2026-12-14', 8, 1, 1, 2026, 12, 6, 2, '2026-12-14 12:10:00');" & _
+                "INSERT INTO OrderDetail (TransactionID, ComputerID, OrderDetailID, ProductID, Amount, OrderStatusID) VALUES (5, 1, 1, 1, 1, 1), (6, 1, 1, 1, 1, 1);" & _
+                "INSERT INTO OrderDiscountDetail VALUES (5, 1, 1, 50, 50, 50), (6, 1, 1, 50, 50, 50);" & _
+                "INSERT INTO PayDetail (TransactionID, ComputerID, PayDetailID, PayTypeID, Amount) VALUES (5, 1, 1, 1, 50), (6, 1, 1, 1, 50)")
+            For Each donMueang As Boolean In {False, True}
+                Dim errNo As Integer = -1, fileName As String = ""
+                Dim text As String = Export(db, donMueang, SaleDate, errNo, fileName, 0)
+                Assert.Equal(0, errNo)
+                Assert.Contains("RC122026/000001|", text)
+                Assert.Contains("RC122026/000005|", text)
+                Assert.DoesNotContain("RC122026/000006|", text)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReceiptsOfANewSessionOnTheSameComputerGetTheNextSessionNumber()
+        Using db As New TestDatabase
+            AddSales(db, "B001|P0001")
+            db.Execute("UPDATE OrderTransaction SET SessionID = 2 WHERE TransactionID IN (2, 3)")
+            Dim fileName As String = ""
+            Dim lines As String() = ExportLines(db, False, fileName)
+            Assert.Equal({"|01|", "|02|", "|02|"}, lines.Skip(1).Take(3).Select(Function(l) l.Substring(l.IndexOf("|2026-12-14|") + 11, 4)).ToArray())
+            lines = ExportLines(db, True, fileName)
+            Assert.Equal({"|01|", "|02|", "|02|"}, lines.Where(Function(l) l.StartsWith("P0001|RC")).Select(Function(l) l.Substring(l.IndexOf("|RD001|") + 6, 4)).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GardeVexNonVatLineOfSeveralUnitsKeepsItsWholeDiscount()
+        Using db As New TestDatabase
+            AddSales(db, "ACC01")
+            db.Execute("UPDATE OrderDetail SET VATType = 0, Amount = 2 WHERE TransactionID = 1 AND OrderDetailID = 2")
+            Dim fileName As String = ""
+            Dim lines As String() = ExportLines(db, False, fileName)
+            Assert.Equal("ACC01|RC122026/000001|RD001|1|2026-12-14|2|1F02|P002|Cake|2|7.00|2.00|0012|37.39|40.00|74.77|5.23|80.00|PA004/06|4.68|5.00|0.00", lines(6))
         End Using
     End Sub
 

@@ -1,4 +1,6 @@
+Imports System.Globalization
 Imports System.IO
+Imports System.Threading
 Imports Xunit
 Imports POSExportDataToOtherSystem
 
@@ -23,6 +25,17 @@ Public Class InventoryOnCloudTests
         Dim files As String() = Directory.GetFiles(folder, prefix & "*.csv")
         Assert.Single(files)
         Return File.ReadAllLines(files(0))
+    End Function
+
+    ''' <summary>Runs export on a machine whose decimal separator is a comma.</summary>
+    Private Shared Function WithDecimalComma(ByVal export As Func(Of Boolean)) As Boolean
+        Dim culture As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+        Try
+            Return export()
+        Finally
+            Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Function
 
     ''' <summary>Receipts of two days: doc type 8 (mapped through type 20), an unmapped doc type 35,
@@ -57,7 +70,7 @@ Public Class InventoryOnCloudTests
             Dim folder As String = NewFolder(db, 6)
             AddSales(db)
             Dim resultText As String = "x"
-            Assert.True(POSExportSaleStockMaterial.ExportSaleStockProductOrMaterialToCSV(db.DBUtil, db.Conn, Day1, Day2, TestDatabase.ShopID, resultText))
+            Assert.True(WithDecimalComma(Function() POSExportSaleStockMaterial.ExportSaleStockProductOrMaterialToCSV(db.DBUtil, db.Conn, Day1, Day2, TestDatabase.ShopID, resultText)))
             Assert.Equal("", resultText)
             Assert.Equal({"14122026|0001|S01|SALE|P001|Latte|3|1",
                           "14122026|0001|S01|SALE|P002|CakeSlice|1.5|2",
@@ -71,7 +84,7 @@ Public Class InventoryOnCloudTests
             Dim folder As String = NewFolder(db, 7)
             AddMaterialDocuments(db)
             db.Execute("INSERT INTO ExportInvOnCloud_ConfigSetting VALUES ('BR9', ',', '0.00', NULL, 'yyyy-MM-dd', NULL, 1, 'POSDEF')")
-            Assert.True(POSExportSaleStockMaterial.ExportSaleStockProductOrMaterialToCSV(db.DBUtil, db.Conn, Day1, Day1, TestDatabase.ShopID, ""))
+            Assert.True(WithDecimalComma(Function() POSExportSaleStockMaterial.ExportSaleStockProductOrMaterialToCSV(db.DBUtil, db.Conn, Day1, Day1, TestDatabase.ShopID, "")))
             Assert.Equal({"SaleDate,BrandCode,ShopCode,MappingDocTypeCode,MaterialCode,MaterialName,Amount",
                           "2026-12-14,BR9,S01,POSDEF,M001,Milk,1.00",
                           "2026-12-14,BR9,S01,SALE,M001,Milk,3.00",
