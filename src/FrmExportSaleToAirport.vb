@@ -61,14 +61,14 @@ Partial Friend Class frmExportSaleToAirport
         Dim exportFolder As String
 
         ' Program property 75 holds both the export type number and the configured folder text.
-        exportType = pRoMiSeProgramProperty.ProgramPropertyFunction.GetProgramPropertyValue(FrontUtil.clsUtilData.POSProgramPropertyList, 75, 0)
+        exportType = pRoMiSeProgramProperty.ProgramPropertyFunction.GetProgramPropertyValue(FrontUtil.clsUtilData.POSProgramPropertyList, PROGRAM_PROPERTY_ID_FOR_EXPORT_TYPE, 0)
         exportFolder = _
-            pRoMiSeProgramProperty.ProgramPropertyFunction.GetProgramPropertyTextValue(FrontUtil.clsUtilData.POSProgramPropertyList, 75, "")
+            pRoMiSeProgramProperty.ProgramPropertyFunction.GetProgramPropertyTextValue(FrontUtil.clsUtilData.POSProgramPropertyList, PROGRAM_PROPERTY_ID_FOR_EXPORT_TYPE, "")
 
         Select Case exportType
             ' Types 2 and 4 use the configured folder. If it is empty or still missing after the
             ' create attempt, they fall back to 1 and 3, which ask for the folder instead.
-            Case 2, 4
+            Case EXPORTTEXTFILE_AIRPORT_GARDEVEX_SAVETOFOLDER, EXPORTTEXTFILE_AIRPORT_DONMEAUNG_SAVETOFOLDER
                 If exportFolder <> "" Then
                     If Not Directory.Exists(exportFolder) Then
                         Try
@@ -82,13 +82,13 @@ Partial Friend Class frmExportSaleToAirport
                 End If
                 If exportFolder = "" Then
                     Select Case exportType
-                        Case 2
-                            exportType = 1
-                        Case 4
-                            exportType = 3
+                        Case EXPORTTEXTFILE_AIRPORT_GARDEVEX_SAVETOFOLDER
+                            exportType = EXPORTTEXTFILE_AIRPORT_GARDEVEX
+                        Case EXPORTTEXTFILE_AIRPORT_DONMEAUNG_SAVETOFOLDER
+                            exportType = EXPORTTEXTFILE_AIRPORT_DONMEAUNG
                     End Select
                 End If
-            Case 1, 3
+            Case EXPORTTEXTFILE_AIRPORT_GARDEVEX, EXPORTTEXTFILE_AIRPORT_DONMEAUNG
             ' Any other type, including the default 0 when property 75 is unset, ends the click
             ' without a message or a log entry.
             Case Else
@@ -98,7 +98,7 @@ Partial Friend Class frmExportSaleToAirport
         ' Types 1 and 3 always ask for the folder. The dialog opens at the configured folder,
         ' which may be empty, and cancelling ends the click without logging.
         Select Case exportType
-            Case 1, 3
+            Case EXPORTTEXTFILE_AIRPORT_GARDEVEX, EXPORTTEXTFILE_AIRPORT_DONMEAUNG
                 fbdExportSale.SelectedPath = exportFolder
                 If fbdExportSale.ShowDialog = Windows.Forms.DialogResult.Cancel Then
                     Exit Sub
@@ -119,15 +119,15 @@ Partial Friend Class frmExportSaleToAirport
         Dim strErrDescription As String = ""
         ' Types 1 and 2 go to one exporter, and types 3 and 4 go to the other.
         Select Case exportType
-            Case 1, 2
+            Case EXPORTTEXTFILE_AIRPORT_GARDEVEX, EXPORTTEXTFILE_AIRPORT_GARDEVEX_SAVETOFOLDER
                 Dim clsExportGardeVex As New ExportSaleForGardeVex
                 fileName = clsExportGardeVex.ExportSaleData(clsVariable.POSDBUtil, clsVariable.POSConn, intErrNumber, _
                                                               strErrDescription, 1, _
                                                               strStartDatePOSFormat, strEndDatePOSFormat, FrontUtil.clsUtilData.POSShopID, _
                                                               intOtherType)
-            Case 3, 4
-                Dim clsExportGardeVex As New ExportSaleForDonmeaung
-                fileName = clsExportGardeVex.ExportSaleData(clsVariable.POSDBUtil, clsVariable.POSConn, intErrNumber, _
+            Case EXPORTTEXTFILE_AIRPORT_DONMEAUNG, EXPORTTEXTFILE_AIRPORT_DONMEAUNG_SAVETOFOLDER
+                Dim clsExportDonmeaung As New ExportSaleForDonmeaung
+                fileName = clsExportDonmeaung.ExportSaleData(clsVariable.POSDBUtil, clsVariable.POSConn, intErrNumber, _
                                                               strErrDescription, 1, _
                                                               strStartDatePOSFormat, strEndDatePOSFormat, FrontUtil.clsUtilData.POSShopID, _
                                                               intOtherType)

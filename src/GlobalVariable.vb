@@ -22,6 +22,11 @@ End Class
 
 Module GlobalVariable
     ''' <summary>
+    ''' The program property whose value is the export type below and whose text value is the
+    ''' export folder.
+    ''' </summary>
+    Friend Const PROGRAM_PROPERTY_ID_FOR_EXPORT_TYPE As Integer = 75
+    ''' <summary>
     ''' Export type numbers 1 to 7, each distinct. The SAVETOFOLDER entries are separate types, not
     ''' flags.
     ''' </summary>

@@ -296,11 +296,11 @@ Public Class POSExportSaleStockMaterial
     ''' written.
     ''' </summary>
     Public Shared Function ExportSaleStockProductOrMaterialToCSV(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection, ByVal startDate As Date, ByVal endDate As Date, ByVal shopID As Integer, ByRef resultText As String) As Boolean
-        Dim saleStockMode As Integer = GetProgramPropertyValue(POSProgramPropertyList, 75, 0)
+        Dim saleStockMode As Integer = GetProgramPropertyValue(POSProgramPropertyList, PROGRAM_PROPERTY_ID_FOR_EXPORT_TYPE, 0)
         Dim saleSummaryFile As String
         ' The text value of property 75 holds the export folder; the numeric value read above
         ' holds the mode.
-        Dim exportTextFileFolder As String = GetProgramPropertyTextValue(POSProgramPropertyList, 75, "")
+        Dim exportTextFileFolder As String = GetProgramPropertyTextValue(POSProgramPropertyList, PROGRAM_PROPERTY_ID_FOR_EXPORT_TYPE, "")
         If exportTextFileFolder = "" Then
             exportTextFileFolder = Application.StartupPath & IO.Path.DirectorySeparatorChar & "ExportDataToInvenOnCloud" & IO.Path.DirectorySeparatorChar
             If Not IO.Directory.Exists(exportTextFileFolder) Then
@@ -337,9 +337,9 @@ Public Class POSExportSaleStockMaterial
         Dim shopCode As String = POSDBSQLFront.POSUtilSQL.GetShopCode(dbUtil, objCnn, shopID)
         Dim headerFileName As String
         Select Case saleStockMode
-            Case 7
+            Case EXPORTTEXTFILE_INVENTORYONCLOUD_MATERIAL
                 headerFileName = "SaleMaterial"
-            Case 6
+            Case EXPORTTEXTFILE_INVENTORYONCLOUD_PRODUCT
                 headerFileName = "SaleProduct"
             Case Else
                 headerFileName = ""
@@ -356,11 +356,11 @@ Public Class POSExportSaleStockMaterial
         Dim strEndDate As String = FormatDateForMySQL(endDate)
         Dim readMsg As String
         Select Case saleStockMode
-            Case 7
+            Case EXPORTTEXTFILE_INVENTORYONCLOUD_MATERIAL
                 readMsg = "Export SaleStock Material : StartDate = " & startDate.ToString("dd/MM/yyyy", ciUS) & ", EndDate = " & endDate.ToString("dd/MM/yyyy", ciUS)
                 WriteTextToExportLogFile(SALESTOCK_EXPORTLOGFOLDER, SALESTOCK_EXPORTLOGFILE, readMsg)
                 Return ExportSaleStockMaterialToCSV(dbUtil, objCnn, saleStockConfig, strStartDate, strEndDate, shopID, exportTextFileFolder, saleSummaryFile, resultText)
-            Case 6
+            Case EXPORTTEXTFILE_INVENTORYONCLOUD_PRODUCT
                 readMsg = "Export SaleStock Product : StartDate = " & startDate.ToString("dd/MM/yyyy", ciUS) & ", EndDate = " & endDate.ToString("dd/MM/yyyy", ciUS)
                 WriteTextToExportLogFile(SALESTOCK_EXPORTLOGFOLDER, SALESTOCK_EXPORTLOGFILE, readMsg)
                 Return ExportSaleStockProductToCSV(dbUtil, objCnn, saleStockConfig, strStartDate, strEndDate, shopID, exportTextFileFolder, saleSummaryFile, resultText)

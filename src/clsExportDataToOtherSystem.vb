@@ -9,7 +9,6 @@ Imports pRoMiSeProgramProperty.ProgramPropertyFunction
 ''' exporter with this object's shared database utility and connection.
 ''' </summary>
 Public Class POSExportDataToOtherSystem
-    Const PROGRAM_PROPERTY_ID_TO_GET_SHOP_ID_FOR_EXPORT As Integer = 75
     Public ExportForSystemType As ExportDataToOtherSystemType
     Private clsVariable As ClassGlobalVariable
     Public Sub New(ByVal dbUtil As POSMySQL.POSControl.CDBUtil, ByVal conn As MySql.Data.MySqlClient.MySqlConnection)
@@ -21,19 +20,19 @@ Public Class POSExportDataToOtherSystem
     Public Sub Airport_ExportSaleDataToTextFile()
         ' Program property 75 picks the export screen. The default 0 matches no case, so no screen
         ' opens when the property is unset.
-        Dim shopID As Integer = GetProgramPropertyValue(FrontUtil.clsUtilData.POSProgramPropertyList, PROGRAM_PROPERTY_ID_TO_GET_SHOP_ID_FOR_EXPORT, 0)
-        Select Case shopID
-            Case 1, 2, 3, 4
+        Dim exportType As Integer = GetProgramPropertyValue(FrontUtil.clsUtilData.POSProgramPropertyList, PROGRAM_PROPERTY_ID_FOR_EXPORT_TYPE, 0)
+        Select Case exportType
+            Case EXPORTTEXTFILE_AIRPORT_GARDEVEX, EXPORTTEXTFILE_AIRPORT_GARDEVEX_SAVETOFOLDER, EXPORTTEXTFILE_AIRPORT_DONMEAUNG, EXPORTTEXTFILE_AIRPORT_DONMEAUNG_SAVETOFOLDER
                 Dim frmExport As New frmExportSaleToAirport(Me.clsVariable)
                 frmExport.ShowDialog()
                 frmExport.Dispose()
 
-            Case 5
+            Case EXPORTTEXTFILE_TELRETRO
                 Dim frmExport As New frmExportSaleToTELRETRO(Me.clsVariable)
                 frmExport.ShowDialog()
                 frmExport.Dispose()
 
-            Case 6, 7
+            Case EXPORTTEXTFILE_INVENTORYONCLOUD_PRODUCT, EXPORTTEXTFILE_INVENTORYONCLOUD_MATERIAL
                 Dim frmExport As New frmExportSaleToInventoryOnCloud(Me.clsVariable)
                 frmExport.ShowDialog()
                 frmExport.Dispose()
@@ -43,10 +42,10 @@ Public Class POSExportDataToOtherSystem
     Public Sub ExportSaleDataToTextFileWhenEndDay(ByVal shopID As Integer, ByVal saleDate As DateTime)
         ' This reads the same property as the airport export. Only values 6 and 7 write a stock
         ' file at day end; any other value does nothing.
-        Dim shopIDFoeExport As Integer = GetProgramPropertyValue(FrontUtil.clsUtilData.POSProgramPropertyList, PROGRAM_PROPERTY_ID_TO_GET_SHOP_ID_FOR_EXPORT, 0)
+        Dim exportType As Integer = GetProgramPropertyValue(FrontUtil.clsUtilData.POSProgramPropertyList, PROGRAM_PROPERTY_ID_FOR_EXPORT_TYPE, 0)
 
-        Select Case shopIDFoeExport
-            Case 6, 7
+        Select Case exportType
+            Case EXPORTTEXTFILE_INVENTORYONCLOUD_PRODUCT, EXPORTTEXTFILE_INVENTORYONCLOUD_MATERIAL
                 Dim resultText As String = ""
                 ' Start and end are both saleDate, so exactly one day is exported. The result text
                 ' is dropped.
@@ -73,8 +72,8 @@ Public Class POSExportDataToOtherSystem
     Public Sub TRCloud_ExportTransactionData_OneTransactionByThread(ByVal transID As Integer, ByVal transComID As Integer)
         ' The background send opens its own connection from POSIPAddress and POSDBName. It does
         ' not share clsVariable.POSConn, which the calling thread keeps using.
-        Dim clsDateData As New ExportDataToTRCloudDataUsingThread(Me.clsVariable.POSDBUtil, POSIPAddress, POSDBName, transID, transComID)
-        Dim aThread As New Threading.Thread(AddressOf clsDateData.ThreadForExportTransactionSale_OneTransaction)
+        Dim clsThreadData As New ExportDataToTRCloudDataUsingThread(Me.clsVariable.POSDBUtil, POSIPAddress, POSDBName, transID, transComID)
+        Dim aThread As New Threading.Thread(AddressOf clsThreadData.ThreadForExportTransactionSale_OneTransaction)
         aThread.Name = "TR" & Format(Now, "ddMMyyyyHHmmss")
         ' A foreground thread keeps the process alive until the send finishes, so closing the
         ' program does not cut it off mid-export.
@@ -94,8 +93,8 @@ Public Class POSExportDataToOtherSystem
         Return clsExport.ExportMemberSaleData_NotSendDataToBuzzeBee(shopID, saleDate, saleDate, resultText)
     End Function
     Public Sub BuzzeBee_ExportMemberSaleData_OneTransactionByThread(ByVal transID As Integer, ByVal transComID As Integer, ByVal isFrontTable As Boolean)
-        Dim clsDateData As New ExportDataToBuzzeBeeDataUsingThread(Me.clsVariable.POSDBUtil, POSIPAddress, POSDBName, transID, transComID, isFrontTable)
-        Dim aThread As New Threading.Thread(AddressOf clsDateData.ThreadForExportMemberSale_OneTransaction)
+        Dim clsThreadData As New ExportDataToBuzzeBeeDataUsingThread(Me.clsVariable.POSDBUtil, POSIPAddress, POSDBName, transID, transComID, isFrontTable)
+        Dim aThread As New Threading.Thread(AddressOf clsThreadData.ThreadForExportMemberSale_OneTransaction)
         aThread.Name = "BuzzeBee" & Format(Now, "ddMMyyyyHHmmss")
         ' Foreground for the same reason as the TRCloud thread.
         aThread.IsBackground = False
