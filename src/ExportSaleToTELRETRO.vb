@@ -97,7 +97,7 @@ Module ExportSaleToTELRETRO
                 End If
 
                 Dim detailRowText As String, headerRowText As String
-                Dim receiptNo As String = "", telretroProductCode As String, groupCode As String
+                Dim receiptNo As String = "", productCode As String, productName As String, groupCode As String
                 Dim TotalAmount, Amount, Price As Decimal
                 Dim telretroPaymentCode As String, telretroMemberCardNo As String
 
@@ -159,16 +159,13 @@ Module ExportSaleToTELRETRO
                     receiptNo = pRoMiSeUtil.pRoMiSeUtil.GetReceiptHeader(dtExportData.Rows(rowIdx)("DocumentTypeHeader"), dtExportData.Rows(rowIdx)("ReceiptYear"), _
                                                                          dtExportData.Rows(rowIdx)("ReceiptMonth"), dtExportData.Rows(rowIdx)("ReceiptID"))
 
-                    ' Here telretroMemberCardNo carries the product code and telretroProductCode
-                    ' the product name, matching the productCode and productName order of
-                    ' CreateStringForDetail. ProductID 0 is a free-text item with an empty code,
-                    ' which pads to ten zeros.
+                    ' ProductID 0 is a free-text item with an empty code, which pads to ten zeros.
                     If dtExportData.Rows(rowIdx)("ProductID") = 0 Then
-                        telretroMemberCardNo = ""
-                        telretroProductCode = dtExportData.Rows(rowIdx)("OtherFoodName")
+                        productCode = ""
+                        productName = dtExportData.Rows(rowIdx)("OtherFoodName")
                     Else
-                        telretroMemberCardNo = dtExportData.Rows(rowIdx)("ProductCode")
-                        telretroProductCode = dtExportData.Rows(rowIdx)("ProductName1")
+                        productCode = dtExportData.Rows(rowIdx)("ProductCode")
+                        productName = dtExportData.Rows(rowIdx)("ProductName1")
                     End If
 
                     If IsDBNull(dtExportData.Rows(rowIdx)("TELRETROProductGroupCode")) Then
@@ -181,7 +178,7 @@ Module ExportSaleToTELRETRO
                         groupCode = MAPPINGPRODUCTGROUP_MISC
                     End If
 
-                    detailRowText = CreateStringForDetail(dtExportData.Rows(rowIdx)("SaleDate"), SeqNo, receiptNo, telretroMemberCardNo, telretroProductCode, groupCode, _
+                    detailRowText = CreateStringForDetail(dtExportData.Rows(rowIdx)("SaleDate"), SeqNo, receiptNo, productCode, productName, groupCode, _
                                                           dtExportData.Rows(rowIdx)("Amount"), dtExportData.Rows(rowIdx)("SalePrice"))
 
                     file.WriteLine(detailRowText)
@@ -222,14 +219,14 @@ Module ExportSaleToTELRETRO
                             Else
                                 groupCode = MAPPINGPRODUCTGROUP_VAT
                             End If
-                            telretroMemberCardNo = "0"
-                            telretroProductCode = "SerivceCharge"
+                            productCode = "0"
+                            productName = "SerivceCharge"
 
                             ' The service charge line is one unit at the full charge. It shares
                             ' the SeqNo of the last item line of the receipt.
                             Price = dtExportData.Rows(rowIdx)("ServiceCharge")
 
-                            detailRowText = CreateStringForDetail(dtExportData.Rows(rowIdx)("SaleDate"), SeqNo, receiptNo, telretroMemberCardNo, telretroProductCode, groupCode, _
+                            detailRowText = CreateStringForDetail(dtExportData.Rows(rowIdx)("SaleDate"), SeqNo, receiptNo, productCode, productName, groupCode, _
                                                                   1, Price)
 
                             file.WriteLine(detailRowText)
@@ -255,14 +252,14 @@ Module ExportSaleToTELRETRO
                             Else
                                 groupCode = MAPPINGPRODUCTGROUP_VAT
                             End If
-                            telretroMemberCardNo = "0"
-                            telretroProductCode = "VAT"
+                            productCode = "0"
+                            productName = "VAT"
 
                             ' For example, TransactionExcludeVAT 70.00 and ServiceChargeVAT 7.00
                             ' give one line of quantity 1 and price 77.00, written as 0000007700.
                             Price = dtExportData.Rows(rowIdx)("TransactionExcludeVAT") + dtExportData.Rows(rowIdx)("ServiceChargeVAT")
 
-                            detailRowText = CreateStringForDetail(dtExportData.Rows(rowIdx)("SaleDate"), SeqNo, receiptNo, telretroMemberCardNo, telretroProductCode, groupCode, _
+                            detailRowText = CreateStringForDetail(dtExportData.Rows(rowIdx)("SaleDate"), SeqNo, receiptNo, productCode, productName, groupCode, _
                                                                   1, Price)
 
                             file.WriteLine(detailRowText)
@@ -535,8 +532,8 @@ Module ExportSaleToTELRETRO
                 Dim ComputerID As Integer = -1
                 Dim SaleDate As Date = Date.MinValue
                 Dim IsNewHeader As Boolean, IsEndOfTransaction As Boolean
-                Dim keySaleTotalPrice As Decimal, keySaleTotalPrice2 As Decimal
-                Dim telretroProductCode As String, productName As String, groupCode As String, paymentCode As String
+                Dim totalQuantity As Decimal, totalSalePrice As Decimal
+                Dim productCode As String, productName As String, groupCode As String, paymentCode As String
                 Dim maxSeqNo As Integer
 
                 ' The loop runs one step past the last row so the final transaction is closed.
@@ -573,15 +570,14 @@ Module ExportSaleToTELRETRO
 
                             file.WriteLine(detailRowText)
 
-                            keySaleTotalPrice = keySaleTotalPrice + 1
-                            keySaleTotalPrice2 = keySaleTotalPrice2 + dtExportData.Rows(RowIndex - 1)("TransactionExcludeVAT")
+                            totalQuantity = totalQuantity + 1
+                            totalSalePrice = totalSalePrice + dtExportData.Rows(RowIndex - 1)("TransactionExcludeVAT")
                         End If
 
                         ProcessName = "Write Summary Data To Text File"
                         maxSeqNo += 1
-                        ' A T line closes each transaction here. keySaleTotalPrice holds its
-                        ' quantity sum and keySaleTotalPrice2 its price sum.
-                        detailRowText = CreateStringForTotalRecord(SaleDate, maxSeqNo, keySaleTotalPrice, keySaleTotalPrice2)
+                        ' A T line closes each transaction here.
+                        detailRowText = CreateStringForTotalRecord(SaleDate, maxSeqNo, totalQuantity, totalSalePrice)
 
                         file.WriteLine(detailRowText)
                     End If
@@ -625,18 +621,18 @@ Module ExportSaleToTELRETRO
 
                         ' Totals and the sequence restart at each new receipt, so SeqNo counts
                         ' within one receipt.
-                        keySaleTotalPrice = 0
-                        keySaleTotalPrice2 = 0
+                        totalQuantity = 0
+                        totalSalePrice = 0
                         maxSeqNo = 0
                     End If
 
                     ProcessName = "Write Detail Data To Text File"
                     maxSeqNo += 1
                     If dtExportData.Rows(RowIndex)("ProductID") = 0 Then
-                        telretroProductCode = ""
+                        productCode = ""
                         productName = dtExportData.Rows(RowIndex)("OtherFoodName")
                     Else
-                        telretroProductCode = dtExportData.Rows(RowIndex)("ProductCode")
+                        productCode = dtExportData.Rows(RowIndex)("ProductCode")
                         productName = dtExportData.Rows(RowIndex)("ProductName1")
                     End If
 
@@ -666,13 +662,13 @@ Module ExportSaleToTELRETRO
                         groupCode = MAPPINGPRODUCTGROUP_MISC
                     End If
 
-                    detailRowText = CreateStringForDetail(SaleDate, maxSeqNo, receiptNo, telretroProductCode, productName, groupCode, _
+                    detailRowText = CreateStringForDetail(SaleDate, maxSeqNo, receiptNo, productCode, productName, groupCode, _
                                                     dtExportData.Rows(RowIndex)("Amount"), dtExportData.Rows(RowIndex)("SalePrice"))
 
                     file.WriteLine(detailRowText)
 
-                    keySaleTotalPrice = keySaleTotalPrice + dtExportData.Rows(RowIndex)("Amount")
-                    keySaleTotalPrice2 = keySaleTotalPrice2 + dtExportData.Rows(RowIndex)("SalePrice")
+                    totalQuantity = totalQuantity + dtExportData.Rows(RowIndex)("Amount")
+                    totalSalePrice = totalSalePrice + dtExportData.Rows(RowIndex)("SalePrice")
                 Next
             End If
 

@@ -80,7 +80,6 @@ Friend Class frmExportSaleToTELRETRO
         If Mid(sPathSaveFile, Len(sPathSaveFile)) <> Path.DirectorySeparatorChar Then
             sPathSaveFile &= Path.DirectorySeparatorChar
         End If
-        Dim iAns As Integer = 1
         Dim sStartDate As String = FormatDateForMySQL(dtpExportStartSaleDate.Value)
         Dim sEndDate As String = FormatDateForMySQL(dtpExportEndSaleDate.Value)
         Dim strResultMsg As String = ""

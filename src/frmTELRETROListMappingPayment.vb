@@ -113,8 +113,7 @@ Friend Class frmTELRETROListMappingPayment
     Private Sub xptDisplayMappingPayment_CellButtonClicked(ByVal sender As Object, ByVal e As XPTable.Events.CellButtonEventArgs) Handles xptDisplayMappingPayment.CellButtonClicked
         'Check for raise event
         Select Case e.Column
-            ' Same position as POSITION_EDITMAPPING, the Edit button column.
-            Case 3
+            Case POSITION_EDITMAPPING
                 EditMappingPaymentData(e.Cell.Row.Index)
             Case Else
                 Exit Sub

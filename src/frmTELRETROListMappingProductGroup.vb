@@ -46,7 +46,7 @@ Friend Class frmTELRETROListMappingProductGroup
         Next
 
         Dim dtVATAndServiceChargeMapping As DataTable = ExportDataToRBSCSQL.GetMappingProductGroupForVATServiceCharge(clsVariable.POSDBUtil, clsVariable.POSConn)
-        ' Both boxes are blanked first, so a missing -1 or -2 row shows an empty code.
+        ' Both boxes are blanked first, so a missing row shows an empty code.
         txtVATRBSCCode.Text = ""
         txtServiceChargeTELRETROCode.Text = ""
         For i = 0 To dtVATAndServiceChargeMapping.Rows.Count - 1
@@ -54,12 +54,12 @@ Friend Class frmTELRETROListMappingProductGroup
                 dtVATAndServiceChargeMapping.Rows(i)("TELRETROProductGroupCode") = ""
             End If
 
-            Dim getProductGroupID As Object = dtVATAndServiceChargeMapping.Rows(i)("ProductGroupID")
-            ' A ProductGroupID of -1 holds the VAT code and -2 the service charge code, the same
-            ' keys the Update button saves with.
-            If getProductGroupID = -1 Then
+            Dim productGroupID As Object = dtVATAndServiceChargeMapping.Rows(i)("ProductGroupID")
+            ' The VAT and service charge codes are kept under the same keys the Update button saves
+            ' with.
+            If productGroupID = ExportSaleToTELRETRO.RBSCPRODUCTGROUPID_VAT Then
                 txtVATRBSCCode.Text = dtVATAndServiceChargeMapping.Rows(i)("TELRETROProductGroupCode")
-            ElseIf getProductGroupID = -2 Then
+            ElseIf productGroupID = ExportSaleToTELRETRO.RBSCPRODUCTGROUPID_SERVICECHARGE Then
                 txtServiceChargeTELRETROCode.Text = dtVATAndServiceChargeMapping.Rows(i)("TELRETROProductGroupCode")
             End If
 
@@ -99,8 +99,7 @@ Friend Class frmTELRETROListMappingProductGroup
     End Sub
 
     Private Sub xptDisplayMappingProductGroup_CellButtonClicked(ByVal sender As Object, ByVal e As XPTable.Events.CellButtonEventArgs) Handles xptDisplayMappingProductGroup.CellButtonClicked
-        Dim ColumnSelectIndex As Integer = e.Column
-        If ColumnSelectIndex = POSITION_EDITMAPPING Then
+        If e.Column = POSITION_EDITMAPPING Then
             Call EditMappingProductGroupData(e.Cell.Row.Index)
         Else
             Exit Sub
@@ -115,8 +114,8 @@ Friend Class frmTELRETROListMappingProductGroup
 
         ' Both codes are saved on every click, whether edited or not; blank or space-only input is
         ' saved as an empty code.
-        ExportDataToRBSCSQL.UpdateMappingProductGroup(clsVariable.POSDBUtil, clsVariable.POSConn, -1, Trim(txtVATRBSCCode.Text))
-        ExportDataToRBSCSQL.UpdateMappingProductGroup(clsVariable.POSDBUtil, clsVariable.POSConn, -2, Trim(txtServiceChargeTELRETROCode.Text))
+        ExportDataToRBSCSQL.UpdateMappingProductGroup(clsVariable.POSDBUtil, clsVariable.POSConn, ExportSaleToTELRETRO.RBSCPRODUCTGROUPID_VAT, Trim(txtVATRBSCCode.Text))
+        ExportDataToRBSCSQL.UpdateMappingProductGroup(clsVariable.POSDBUtil, clsVariable.POSConn, ExportSaleToTELRETRO.RBSCPRODUCTGROUPID_SERVICECHARGE, Trim(txtServiceChargeTELRETROCode.Text))
 
         POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog("Update ข้อมูลเรียบร้อย", "Update Data Success", MessageBoxIcon.Information)
 
