@@ -15,11 +15,9 @@ Class ExportSaleForDonmeaung
         Try
             Dim FilterData As String = ""
             Dim FilterShop As String = ""
-            Dim CompanyCode As String = ""
 
             Dim dtProperty As DataTable = objDB.List("SELECT * FROM Property WHERE ID=1", objCnn)
-            Dim Branch As String = "p." & ProductNameForReport(1, objCnn) & " As ProductName"
-            Dim IsFinishTransaction As Boolean = False
+            Dim ProductNameField As String = "p." & ProductNameForReport(1, objCnn) & " As ProductName"
 
             If ShopID = 0 Then
                 Dim dtProductLevel As DataTable = ExportToAirportSQL.GetProductLevelForExportDataToAirport(dbUtil, objCnn)
@@ -50,15 +48,11 @@ Class ExportSaleForDonmeaung
                 FilterShopForVoid = " AND 0=1"
             End If
 
-            Dim Sorting As String = " a.DocType,a.ReceiptYear,a.ReceiptMonth,a.ReceiptID,b.OrderDetailID,d.PayTypeID"
             Dim SessionTimeOfTable As String = Now.Year.ToString & Now.Month.ToString & Now.Day.ToString & Now.Hour.ToString & Now.Minute.ToString & Now.Second.ToString & Now.Millisecond.ToString
             Dim dtPayType As DataTable
-            Dim FilterImportAmount As String = "select * from BankName where 0=1"
 
             dtPayType = GetSalePayType(ShopID.ToString, StartDate, EndDate, objCnn)
 
-            Dim TableNameForPayment As String = ""
-            Dim TableNameForDOSale As String = ""
 
             objDB.sqlExecute("DROP TABLE IF EXISTS DummySaleSummary", objCnn)
             objDB.sqlExecute("create table DummySaleSummary (TransactionID int, ComputerID int,Amount decimal(18,4),Price decimal(18,4),RetailPrice decimal(18,4),SalePrice decimal(18,4), Discount decimal(16,2), DiscountVAT decimal(16,2),DiscountBeforeVAT decimal(16,2))", objCnn)
@@ -117,29 +111,27 @@ Class ExportSaleForDonmeaung
             End If
 
             Dim ReceiptType As String = ""
-            Dim ReceiptNumber As String = ""
             Dim TaxID As String = ""
             Dim UserID As String = ""
-            Dim TotalBillDisc As String = ""
             Dim UserName As String = ""
             Dim Ref_No As String = ""
             Dim Note1 As String = ""
             Dim Note2 As String = ""
-            Dim PaymentCode As String = "PA004/06"
+            Dim PromotionCode As String = "PA004/06"
             Dim OtherFoodHeader As String = ""
-            Dim FilterBank As String = "0012"
+            Dim GroupCode As String = "0012"
             Dim LastTransID As Integer = 0
             Dim LastComputerID As Integer = 0
-            Dim TotalBeforeServiceCharge As Double = 0
-            Dim TotalBeforeVoidAmount As Double = 0
-            Dim TotalNetBeforeVoidAmount As Double = 0
-            Dim TotalBeforeServiceChargeVoidAmount As Double = 0
-            Dim TriggerDiscBeforeVAT As Double = 0
-            Dim TotalTriggerDisc_Comm As Double = 0
-            Dim TotalVoidAmount As Double = 0
+            Dim AllocatedNetAmount As Double = 0
+            Dim AllocatedVATAmount As Double = 0
+            Dim AllocatedTotalAmount As Double = 0
+            Dim AllocatedSCAmount As Double = 0
+            Dim DiscountBeforeVAT As Double = 0
+            Dim DiscountAmount As Double = 0
+            Dim TotalOldRetailPrice As Double = 0
             Dim SumTotalNetAmount As Double = 0
-            Dim ProductCode As String = "1F02"
-            Dim dtMapProductCodeDataInPOSConfigFile As DataTable = objDB.List("select * from ProgramPropertyValue where ProgramTypeID=1 AND PropertyID=76 AND KeyID=" & ShopID.ToString, objCnn)
+            Dim CodeType As String = "1F02"
+            Dim dtCodeTypeProperty As DataTable = objDB.List("select * from ProgramPropertyValue where ProgramTypeID=1 AND PropertyID=76 AND KeyID=" & ShopID.ToString, objCnn)
 
             If dtData.Rows.Count > 0 Then
                 SaleDate = dtData.Rows(0)("SaleDate")
@@ -185,32 +177,32 @@ Class ExportSaleForDonmeaung
                     End If
                 End If
 
-                Dim ReceiptNumber1 As String
+                Dim ReceiptNumber As String
                 If IsDBNull(dtData.Rows(j)("ReceiptID")) Or IsDBNull(dtData.Rows(j)("ReceiptMonth")) Or IsDBNull(dtData.Rows(j)("ReceiptYear")) Then
-                    ReceiptNumber1 = "-"
+                    ReceiptNumber = "-"
                 Else
-                    ReceiptNumber1 = GetReceiptHeader(ReceiptHeader, dtData.Rows(j)("ReceiptYear"), dtData.Rows(j)("ReceiptMonth"), dtData.Rows(j)("ReceiptID"))
+                    ReceiptNumber = GetReceiptHeader(ReceiptHeader, dtData.Rows(j)("ReceiptYear"), dtData.Rows(j)("ReceiptMonth"), dtData.Rows(j)("ReceiptID"))
                 End If
-                Dim FirstDifference As Double = dtData.Rows(j)("RetailPrice") - dtData.Rows(j)("SalePrice")
-                If FirstDifference > 0 Then
-                    PaymentCode = "PA004/06"
+                Dim ReceiptDiscount As Double = dtData.Rows(j)("RetailPrice") - dtData.Rows(j)("SalePrice")
+                If ReceiptDiscount > 0 Then
+                    PromotionCode = "PA004/06"
                 Else
-                    PaymentCode = ""
+                    PromotionCode = ""
                 End If
 
                 Dim dtPromo As DataTable = objDB.List("select * from paybyvoucher a, voucherdetail b where a.VoucherTypeID=b.VoucherTypeID AND TransactionID=" & dtData.Rows(j)("TransactionID").ToString & " AND ComputerID=" & dtData.Rows(j)("ComputerID").ToString, objCnn)
                 If dtPromo.Rows.Count > 0 Then
-                    If dtPromo.Columns.Contains("PromoCode") Then PaymentCode = dtPromo.Rows(0)("PromoCode")
+                    If dtPromo.Columns.Contains("PromoCode") Then PromotionCode = dtPromo.Rows(0)("PromoCode")
                 End If
 
-                Dim dtPayType1 As DataTable = objDB.List("select * from PayDetail a, PayType b where a.PayTypeID=b.TypeID AND TransactionID=" & dtData.Rows(j)("TransactionID").ToString & " AND ComputerID=" & dtData.Rows(j)("ComputerID").ToString, objCnn)
-                If dtPayType1.Rows.Count > 0 Then
-                    If dtPayType1.Rows(0)("PayTypeID") >= 10 Then PaymentCode = dtPayType1.Rows(0)("PayTypeCode")
+                Dim dtPayDetail As DataTable = objDB.List("select * from PayDetail a, PayType b where a.PayTypeID=b.TypeID AND TransactionID=" & dtData.Rows(j)("TransactionID").ToString & " AND ComputerID=" & dtData.Rows(j)("ComputerID").ToString, objCnn)
+                If dtPayDetail.Rows.Count > 0 Then
+                    If dtPayDetail.Rows(0)("PayTypeID") >= 10 Then PromotionCode = dtPayDetail.Rows(0)("PayTypeCode")
                 End If
                 strData = strData.Append("[SALE]" & Newline)
                 SaleDate = dtData.Rows(j)("SaleDate")
                 strData = strData.Append(ProductionCode & ItemSplit)
-                strData = strData.Append(ReceiptNumber1 & ItemSplit)
+                strData = strData.Append(ReceiptNumber & ItemSplit)
                 strData = strData.Append(SaleDate.ToString("yyyy-MM-dd", InvC) & ItemSplit)
                 strData = strData.Append(dtData.Rows(j)("RegistrationNumber") & ItemSplit)
                 strData = strData.Append(tmpCounter & ItemSplit)
@@ -247,9 +239,9 @@ Class ExportSaleForDonmeaung
 " where a.ReceiptID > 0 AND a.TransactionID=" & dtData.Rows(j)("TransactionID").ToString & " AND a.ComputerID=" & dtData.Rows(j)("ComputerID").ToString & " AND dt.LangID=" & LangID.ToString & " Order By a.DocType,a.CloseComputerID,a.ReceiptYear,a.ReceiptMonth,a.ReceiptID,c.OrderDetailID"
 
                 Dim dtSale As DataTable = objDB.List(strSQLSaleDetail, objCnn)
-                If dtMapProductCodeDataInPOSConfigFile.Rows.Count > 0 Then
-                    If IsDBNull(dtMapProductCodeDataInPOSConfigFile.Rows(0)("PropertyTextValue")) = False Then
-                        If Trim(dtMapProductCodeDataInPOSConfigFile.Rows(0)("PropertyTextValue")) <> "" Then ProductCode = Left(Trim(dtMapProductCodeDataInPOSConfigFile.Rows(0)("PropertyTextValue")), 4)
+                If dtCodeTypeProperty.Rows.Count > 0 Then
+                    If IsDBNull(dtCodeTypeProperty.Rows(0)("PropertyTextValue")) = False Then
+                        If Trim(dtCodeTypeProperty.Rows(0)("PropertyTextValue")) <> "" Then CodeType = Left(Trim(dtCodeTypeProperty.Rows(0)("PropertyTextValue")), 4)
                     End If
                 End If
 
@@ -257,7 +249,7 @@ Class ExportSaleForDonmeaung
                 For i As Integer = 0 To dtSale.Rows.Count - 1
                     SaleDate = dtSale.Rows(i)("SaleDate")
                     strData = strData.Append((i + 1).ToString & ItemSplit)
-                    strData = strData.Append(ProductCode & ItemSplit)
+                    strData = strData.Append(CodeType & ItemSplit)
                     If IsDBNull(dtSale.Rows(i)("ProductCode")) = False Then
                         If Trim(dtSale.Rows(i)("ProductCode")) <> "" Then
                             strData = strData.Append(dtSale.Rows(i)("ProductCode") & ItemSplit)
@@ -302,7 +294,7 @@ Class ExportSaleForDonmeaung
 
                     strData = strData.Append(Format(dtSale.Rows(i)("VATPercent"), "##0.00") & ItemSplit)
                     strData = strData.Append(Format(dtSale.Rows(i)("Amount"), "##0.00") & ItemSplit)
-                    strData = strData.Append(FilterBank & ItemSplit)
+                    strData = strData.Append(GroupCode & ItemSplit)
                     Dim NetAmount As Double
                     Dim VATAmount As Double
                     Dim TotalAmount As Double
@@ -310,86 +302,86 @@ Class ExportSaleForDonmeaung
                         NetAmount = Math.Round((dtSale.Rows(i)("SalePrice") * 100) / (100 + dtSale.Rows(i)("VATPercent")), 2)
                         VATAmount = dtSale.Rows(i)("SalePrice") - NetAmount
                         TotalAmount = dtSale.Rows(i)("SalePrice")
-                        TotalTriggerDisc_Comm = dtSale.Rows(i)("TotalRetailPrice") - dtSale.Rows(i)("SalePrice")
-                        TriggerDiscBeforeVAT = TotalTriggerDisc_Comm - Math.Round((TotalTriggerDisc_Comm * dtSale.Rows(i)("VATPercent")) / (100 + dtSale.Rows(i)("VATPercent")), 2)
-                        If dtSale.Rows(i)("TransactionStatusID") = 2 Then TotalVoidAmount += dtSale.Rows(i)("TotalRetailPrice")
+                        DiscountAmount = dtSale.Rows(i)("TotalRetailPrice") - dtSale.Rows(i)("SalePrice")
+                        DiscountBeforeVAT = DiscountAmount - Math.Round((DiscountAmount * dtSale.Rows(i)("VATPercent")) / (100 + dtSale.Rows(i)("VATPercent")), 2)
+                        If dtSale.Rows(i)("TransactionStatusID") = 2 Then TotalOldRetailPrice += dtSale.Rows(i)("TotalRetailPrice")
                     ElseIf dtSale.Rows(i)("VATType") = 2 Then
                         NetAmount = dtSale.Rows(i)("SalePrice")
                         VATAmount = Math.Round((dtSale.Rows(i)("SalePrice") * dtSale.Rows(i)("VATPercent")) / 100, 2)
                         TotalAmount = dtSale.Rows(i)("SalePrice") + VATAmount
-                        TriggerDiscBeforeVAT = dtSale.Rows(i)("TotalRetailPrice") - dtSale.Rows(i)("SalePrice")
-                        TotalTriggerDisc_Comm = (TotalTriggerDisc_Comm * dtSale.Rows(i)("VATPercent")) / 100
-                        If dtSale.Rows(i)("TransactionStatusID") = 2 Then TotalVoidAmount += dtSale.Rows(i)("TotalRetailPrice") + Math.Round((dtSale.Rows(i)("TotalRetailPrice") * dtSale.Rows(i)("VATPercent")) / 100, 2)
+                        DiscountBeforeVAT = dtSale.Rows(i)("TotalRetailPrice") - dtSale.Rows(i)("SalePrice")
+                        DiscountAmount = (DiscountAmount * dtSale.Rows(i)("VATPercent")) / 100
+                        If dtSale.Rows(i)("TransactionStatusID") = 2 Then TotalOldRetailPrice += dtSale.Rows(i)("TotalRetailPrice") + Math.Round((dtSale.Rows(i)("TotalRetailPrice") * dtSale.Rows(i)("VATPercent")) / 100, 2)
                     Else
                         NetAmount = dtSale.Rows(i)("SalePrice")
                         VATAmount = 0
                         TotalAmount = dtSale.Rows(i)("SalePrice") + VATAmount
-                        TotalTriggerDisc_Comm = (dtSale.Rows(i)("TotalRetailPrice") - dtSale.Rows(i)("SalePrice")) / dtSale.Rows(i)("Amount")
-                        TriggerDiscBeforeVAT = TotalTriggerDisc_Comm * 100 / (100 + dtSale.Rows(i)("VATPercent"))
-                        If dtSale.Rows(i)("TransactionStatusID") = 2 Then TotalVoidAmount += dtSale.Rows(i)("TotalRetailPrice")
+                        DiscountAmount = (dtSale.Rows(i)("TotalRetailPrice") - dtSale.Rows(i)("SalePrice")) / dtSale.Rows(i)("Amount")
+                        DiscountBeforeVAT = DiscountAmount * 100 / (100 + dtSale.Rows(i)("VATPercent"))
+                        If dtSale.Rows(i)("TransactionStatusID") = 2 Then TotalOldRetailPrice += dtSale.Rows(i)("TotalRetailPrice")
                     End If
 
                     If dtSale.Rows(i)("TransactionStatusID") = 2 Then SumTotalNetAmount += TotalAmount
                     Dim TotalSCAmount As Double = Math.Round(dtSale.Rows(i)("TotalSC"), 2)
                     If i = 0 Then
-                        TotalBeforeServiceCharge += NetAmount
-                        TotalBeforeVoidAmount += VATAmount
-                        TotalNetBeforeVoidAmount += TotalAmount
-                        TotalBeforeServiceChargeVoidAmount += TotalSCAmount
+                        AllocatedNetAmount += NetAmount
+                        AllocatedVATAmount += VATAmount
+                        AllocatedTotalAmount += TotalAmount
+                        AllocatedSCAmount += TotalSCAmount
                     Else
                         If i <> dtSale.Rows.Count - 1 Then
                             If dtSale.Rows(i)("PKey") = dtSale.Rows(i + 1)("PKey") Then
-                                TotalBeforeServiceCharge += NetAmount
-                                TotalBeforeVoidAmount += VATAmount
-                                TotalNetBeforeVoidAmount += TotalAmount
-                                TotalBeforeServiceChargeVoidAmount += TotalSCAmount
+                                AllocatedNetAmount += NetAmount
+                                AllocatedVATAmount += VATAmount
+                                AllocatedTotalAmount += TotalAmount
+                                AllocatedSCAmount += TotalSCAmount
                             End If
                         End If
                     End If
-                    If TotalTriggerDisc_Comm > 0 Then
-                        PaymentCode = "PA004/06"
+                    If DiscountAmount > 0 Then
+                        PromotionCode = "PA004/06"
                     Else
-                        PaymentCode = ""
+                        PromotionCode = ""
                     End If
 
                     dtPromo = objDB.List("select * from paybyvoucher a, voucherdetail b where a.VoucherTypeID=b.VoucherTypeID AND TransactionID=" & dtSale.Rows(i)("TransactionID").ToString & " AND ComputerID=" & dtSale.Rows(i)("ComputerID").ToString, objCnn)
                     If dtPromo.Rows.Count > 0 Then
-                        If dtPromo.Columns.Contains("PromoCode") Then PaymentCode = dtPromo.Rows(0)("PromoCode")
+                        If dtPromo.Columns.Contains("PromoCode") Then PromotionCode = dtPromo.Rows(0)("PromoCode")
                     End If
-                    dtPayType1 = objDB.List("select * from PayDetail a, PayType b where a.PayTypeID=b.TypeID AND TransactionID=" & dtSale.Rows(i)("TransactionID").ToString & " AND ComputerID=" & dtSale.Rows(i)("ComputerID").ToString & " order by a.PayTypeID DESC", objCnn)
-                    If dtPayType1.Rows.Count > 0 Then
-                        If dtPayType1.Rows(0)("PayTypeID") >= 10 Then PaymentCode = dtPayType1.Rows(0)("PayTypeCode")
+                    dtPayDetail = objDB.List("select * from PayDetail a, PayType b where a.PayTypeID=b.TypeID AND TransactionID=" & dtSale.Rows(i)("TransactionID").ToString & " AND ComputerID=" & dtSale.Rows(i)("ComputerID").ToString & " order by a.PayTypeID DESC", objCnn)
+                    If dtPayDetail.Rows.Count > 0 Then
+                        If dtPayDetail.Rows(0)("PayTypeID") >= 10 Then PromotionCode = dtPayDetail.Rows(0)("PayTypeCode")
                     End If
 
                     If dtSale.Rows.Count > 1 Then
                         If i = dtSale.Rows.Count - 1 Then
                             NetSaleForTransaction = dtSale.Rows(i)("TransactionVATable") - Math.Round(dtSale.Rows(i)("VATAmount"), 2)
-                            NetAmount = NetSaleForTransaction - TotalBeforeServiceCharge
-                            VATAmount = Math.Round(dtSale.Rows(i)("VATAmount"), 2) - TotalBeforeVoidAmount
-                            TotalAmount = dtSale.Rows(i)("TransactionVATable") - TotalNetBeforeVoidAmount
-                            TotalSCAmount = dtSale.Rows(i)("ServiceCharge") + dtSale.Rows(i)("ServiceChargeVAT") - TotalBeforeServiceChargeVoidAmount
-                            TotalBeforeServiceCharge = 0
-                            TotalBeforeVoidAmount = 0
-                            TotalNetBeforeVoidAmount = 0
-                            TotalBeforeServiceChargeVoidAmount = 0
+                            NetAmount = NetSaleForTransaction - AllocatedNetAmount
+                            VATAmount = Math.Round(dtSale.Rows(i)("VATAmount"), 2) - AllocatedVATAmount
+                            TotalAmount = dtSale.Rows(i)("TransactionVATable") - AllocatedTotalAmount
+                            TotalSCAmount = dtSale.Rows(i)("ServiceCharge") + dtSale.Rows(i)("ServiceChargeVAT") - AllocatedSCAmount
+                            AllocatedNetAmount = 0
+                            AllocatedVATAmount = 0
+                            AllocatedTotalAmount = 0
+                            AllocatedSCAmount = 0
                         Else
                             If dtSale.Rows(i)("PKey") <> dtSale.Rows(i + 1)("PKey") Then
                                 NetSaleForTransaction = dtSale.Rows(i)("TransactionVATable") - Math.Round(dtSale.Rows(i)("VATAmount"), 2)
-                                NetAmount = NetSaleForTransaction - TotalBeforeServiceCharge
-                                VATAmount = Math.Round(dtSale.Rows(i)("VATAmount"), 2) - TotalBeforeVoidAmount
-                                TotalAmount = dtSale.Rows(i)("TransactionVATable") - TotalNetBeforeVoidAmount
-                                TotalSCAmount = dtSale.Rows(i)("ServiceCharge") + dtSale.Rows(i)("ServiceChargeVAT") - TotalBeforeServiceChargeVoidAmount
-                                TotalBeforeServiceCharge = 0
-                                TotalBeforeVoidAmount = 0
-                                TotalNetBeforeVoidAmount = 0
-                                TotalBeforeServiceChargeVoidAmount = 0
+                                NetAmount = NetSaleForTransaction - AllocatedNetAmount
+                                VATAmount = Math.Round(dtSale.Rows(i)("VATAmount"), 2) - AllocatedVATAmount
+                                TotalAmount = dtSale.Rows(i)("TransactionVATable") - AllocatedTotalAmount
+                                TotalSCAmount = dtSale.Rows(i)("ServiceCharge") + dtSale.Rows(i)("ServiceChargeVAT") - AllocatedSCAmount
+                                AllocatedNetAmount = 0
+                                AllocatedVATAmount = 0
+                                AllocatedTotalAmount = 0
+                                AllocatedSCAmount = 0
                             End If
                         End If
                     Else
-                        TotalBeforeServiceCharge = 0
-                        TotalBeforeVoidAmount = 0
-                        TotalNetBeforeVoidAmount = 0
-                        TotalBeforeServiceChargeVoidAmount = 0
+                        AllocatedNetAmount = 0
+                        AllocatedVATAmount = 0
+                        AllocatedTotalAmount = 0
+                        AllocatedSCAmount = 0
                     End If
                     strData = strData.Append(Format(TotalAmount / dtSale.Rows(i)("Amount"), "##0.00") & ItemSplit)
                     strData = strData.Append(Format(VATAmount, "##0.00") & ItemSplit)
@@ -404,10 +396,10 @@ Class ExportSaleForDonmeaung
             Next
 
 
-            Dim FilterData2 As String
-            FilterData2 = "select a.SaleDate,pd.PayTypeID,SUM(pd.Amount) As PaidAmount" & _
+            Dim strSQLSalePayment As String
+            strSQLSalePayment = "select a.SaleDate,pd.PayTypeID,SUM(pd.Amount) As PaidAmount" & _
 " FROM OrderTransaction a left outer join DocumentType dt ON a.DocType=dt.DocumentTypeID AND (a.CloseComputerID=dt.ComputerID OR a.ShopID=dt.ShopID) left outer join ComputerName b ON a.CloseComputerID=b.ComputerID left outer join ProductLevel pl ON a.ShopID=pl.ProductLevelID left outer join CompanyProfile cp ON a.ShopID=cp.CompanyID left outer join DummySaleSummary c ON a.TransactionID=c.TransactionID AND a.ComputerID=c.ComputerID left outer join PayDetail pd ON a.TransactionID=pd.TransactionID AND a.ComputerID=pd.ComputerID where a.ReceiptID > 0 " & FilterData & " AND dt.LangID=" & LangID.ToString & " group by a.SaleDate,pd.PayTypeID Order By a.DocType,a.CloseComputerID,a.ReceiptYear,a.ReceiptMonth,a.ReceiptID"
-            dtData = objDB.List(FilterData2, objCnn)
+            dtData = objDB.List(strSQLSalePayment, objCnn)
             strData = strData.Append("[SALE_PAYMENT_DATA]" & Newline)
             For j As Integer = 0 To dtData.Rows.Count - 1
                 SaleDate = dtData.Rows(j)("SaleDate")
