@@ -187,7 +187,7 @@ Friend Class ExportSaleForGardeVex
 
             strHeaderDoc = BlankAccountCode & "_Sales_" & Trim(Replace(Replace(Replace(Replace(Replace(StartDate, "{", ""), "}", ""), "'", ""), "-", ""), "d", "")) & "_" & Now.ToString("HHmmss", InvC) & ".txt"
 
-            Dim dt8 As DataTable = GetDocType(1, 0, CStr(8), 1, objCnn)
+            Dim dt8 As DataTable = GetDocType(1, 0, "8", 1, objCnn)
             strReceiptBookShopDoc = ""
 
             If dt8.Rows.Count > 0 Then

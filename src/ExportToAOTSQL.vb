@@ -206,7 +206,7 @@ Public Class ExportToAOTSQL
                             " Sum(ServiceChargeVAT) as ServiceChargeVAT " & _
                             "From Export_Sale_OrderDetail od LEFT OUTER JOIN Products p ON od.ProductID = p.ProductID " & _
                             " LEFT OUTER JOIN ProductDept pd ON p.ProductDeptID = pd.ProductDeptID " & _
-                            "Where od.TransactionID = " & transID & " AND od.ComputerID = " & transComID & " AND od.OrderStatusID <> " & 3 & " " & _
+                            "Where od.TransactionID = " & transID & " AND od.ComputerID = " & transComID & " AND od.OrderStatusID <> 3 " & _
                             "Group By pd.ProductDeptCode, pd.ProductDeptName, od.ProductCode, od.ProductName, od.ProductSetType, od.VATType, od.HasServiceCharge " & _
                             "Order By OrderDetailID "
 

@@ -48,15 +48,15 @@ Public Class SaleStockMaterialSQL
     ''' </summary>
     Friend Shared Function GetStockProductDetail(ByVal dbUtil As CDBUtil, ByVal objCnn As MySqlConnection,
                                                   ByVal shopID As Integer, ByVal startDate As String, ByVal endDate As String) As DataTable
-        Dim searchTransactionStatus As String = "" & 2 & ", " & 11
-        Dim searchOrderStatus As String = "" & 1 & ", " & 5 & ", " & 2
+        Dim searchTransactionStatus As String = "2, 11"
+        Dim searchOrderStatus As String = "1, 5, 2"
         Dim selText As String = "SELECT ot.TransactionStatusID, p.ProductCode, p.ProductName, pl.ProductLevelID, pl.ProductLevelCode, pl.ProductLevelName, " & _
                   " od.SaleMode, ot.SaleDate, md.MappingCode, Sum(od.Amount) as ProductAmount FROM OrderTransaction ot INNER JOIN OrderDetail od ON ot.TransactionID = od.TransactionID AND ot.ComputerID = od.ComputerID " & _
                   " INNER JOIN Products p ON od.ProductID = p.ProductID " & _
                   " INNER JOIN ProductLevel pl ON ot.ShopID = pl.ProductLevelID " & _
                   " LEFT OUTER JOIN ExportInvOnCloud_MappingDocumentType md ON (md.DocumentTypeID = ot.DocType" & _
-                  " AND ot.DocType <> " & 8 & ") OR " & _
-                  " (md.DocumentTypeID = 20 AND ot.DocType = " & 8 & ")" & _
+                  " AND ot.DocType <> 8) OR " & _
+                  " (md.DocumentTypeID = 20 AND ot.DocType = 8)" & _
                   " WHERE ot.SaleDate >= " & startDate & " AND ot.SaleDate <= " & endDate & _
                   " AND ot.ShopID = " & shopID & " AND  ot.TransactionStatusID IN (" & searchTransactionStatus & ")" & _
                   " AND od.OrderStatusID IN (" & searchOrderStatus & ")" & _
