@@ -409,11 +409,11 @@ Module ExportSaleAOT
             receiptData.salesId = ""
             receiptData.cashierId = loginStaffCode
             receiptData.taxInvoice = dtTransactionDetail.Rows(0)("ReceiptNo")
-            Dim forTransactionStatus As Integer
+            Dim amountSign As Integer
             ' Status 5 is a void. The sign -1 makes every amount, item and payment below negative.
             ' The cancelled invoice is this same receipt number, dated with the current POS date.
             If forTransStatus = 5 Then
-                forTransactionStatus = -1
+                amountSign = -1
                 receiptData.cancelTaxInvoice = receiptData.taxInvoice
                 receiptData.cancelTaxInvoiceDate = clsUtilData.POSCurrentDate
                 ' The cancelling POS name is this terminal's. The config is looked up again when
@@ -435,7 +435,7 @@ Module ExportSaleAOT
             Else
                 ' Any status other than 5 sends positive amounts with empty cancel fields.
                 ' DateTime.MinValue stands in for the missing cancel date.
-                forTransactionStatus = 1
+                amountSign = 1
                 receiptData.cancelTaxInvoice = ""
                 receiptData.cancelTaxInvoiceDate = DateTime.MinValue
                 receiptData.cancelTaxInvoicePosName = ""
@@ -459,17 +459,17 @@ Module ExportSaleAOT
             ' are the same in both modes.
             If POSShopProperty("DisplayReceiptVATableType") = 2 Then
                 receiptData.vatType = 2
-                receiptData.subtotal = forTransactionStatus * dtTransactionDetail.Rows(0)("TotalRetailPriceBeforeVAT")
-                receiptData.discount = forTransactionStatus * dtTransactionDetail.Rows(0)("DiscountPriceBeforeVAT")
-                receiptData.serviceCharge = forTransactionStatus * dtTransactionDetail.Rows(0)("ServiceChargeBeforeVAT")
+                receiptData.subtotal = amountSign * dtTransactionDetail.Rows(0)("TotalRetailPriceBeforeVAT")
+                receiptData.discount = amountSign * dtTransactionDetail.Rows(0)("DiscountPriceBeforeVAT")
+                receiptData.serviceCharge = amountSign * dtTransactionDetail.Rows(0)("ServiceChargeBeforeVAT")
             Else
                 receiptData.vatType = 1
-                receiptData.subtotal = forTransactionStatus * dtTransactionDetail.Rows(0)("TotalRetailPrice")
-                receiptData.discount = forTransactionStatus * dtTransactionDetail.Rows(0)("DiscountPrice")
-                receiptData.serviceCharge = forTransactionStatus * dtTransactionDetail.Rows(0)("ServiceCharge")
+                receiptData.subtotal = amountSign * dtTransactionDetail.Rows(0)("TotalRetailPrice")
+                receiptData.discount = amountSign * dtTransactionDetail.Rows(0)("DiscountPrice")
+                receiptData.serviceCharge = amountSign * dtTransactionDetail.Rows(0)("ServiceCharge")
             End If
-            receiptData.vat = forTransactionStatus * dtTransactionDetail.Rows(0)("TransactionVAT")
-            receiptData.total = forTransactionStatus * dtTransactionDetail.Rows(0)("ReceiptSalePrice")
+            receiptData.vat = amountSign * dtTransactionDetail.Rows(0)("TransactionVAT")
+            receiptData.total = amountSign * dtTransactionDetail.Rows(0)("ReceiptSalePrice")
             receiptData.change = 0
 
             '-----------------------------
@@ -504,19 +504,19 @@ Module ExportSaleAOT
                     ' Unit price is the line total divided by quantity. Example: TotalRetailPrice
                     ' 300 with Amount 3 sends price 100 and amount 300, or -100 and -300 on a
                     ' void.
-                    receiptItem.price = forTransactionStatus * (dtProductDetail.Rows(i)("TotalRetailPriceBeforeVAT") / dtProductDetail.Rows(i)("Amount"))
-                    receiptItem.amount = forTransactionStatus * (dtProductDetail.Rows(i)("TotalRetailPriceBeforeVAT"))
-                    receiptItem.discount = forTransactionStatus * (dtProductDetail.Rows(i)("DiscountPriceBeforeVAT"))
-                    receiptItem.serviceCharge = forTransactionStatus * (dtProductDetail.Rows(i)("ServiceChargeBeforeVAT"))
+                    receiptItem.price = amountSign * (dtProductDetail.Rows(i)("TotalRetailPriceBeforeVAT") / dtProductDetail.Rows(i)("Amount"))
+                    receiptItem.amount = amountSign * (dtProductDetail.Rows(i)("TotalRetailPriceBeforeVAT"))
+                    receiptItem.discount = amountSign * (dtProductDetail.Rows(i)("DiscountPriceBeforeVAT"))
+                    receiptItem.serviceCharge = amountSign * (dtProductDetail.Rows(i)("ServiceChargeBeforeVAT"))
                 Else
-                    receiptItem.price = forTransactionStatus * (dtProductDetail.Rows(i)("TotalRetailPrice") / dtProductDetail.Rows(i)("Amount"))
-                    receiptItem.amount = forTransactionStatus * (dtProductDetail.Rows(i)("TotalRetailPrice"))
-                    receiptItem.discount = forTransactionStatus * (dtProductDetail.Rows(i)("DiscountPrice"))
-                    receiptItem.serviceCharge = forTransactionStatus * (dtProductDetail.Rows(i)("ServiceCharge"))
+                    receiptItem.price = amountSign * (dtProductDetail.Rows(i)("TotalRetailPrice") / dtProductDetail.Rows(i)("Amount"))
+                    receiptItem.amount = amountSign * (dtProductDetail.Rows(i)("TotalRetailPrice"))
+                    receiptItem.discount = amountSign * (dtProductDetail.Rows(i)("DiscountPrice"))
+                    receiptItem.serviceCharge = amountSign * (dtProductDetail.Rows(i)("ServiceCharge"))
                 End If
                 ' Item VAT is the sum of service-charge VAT and sale-price VAT, with the void sign
                 ' applied.
-                receiptItem.vat = forTransactionStatus * (dtProductDetail.Rows(i)("ServiceChargeVAT") + dtProductDetail.Rows(i)("SalePriceVAT"))
+                receiptItem.vat = amountSign * (dtProductDetail.Rows(i)("ServiceChargeVAT") + dtProductDetail.Rows(i)("SalePriceVAT"))
 
                 ' Every item is sent with unit code EA.
                 receiptItem.unitCode = "EA"
@@ -554,7 +554,7 @@ Module ExportSaleAOT
                 ' For PayTypeID 1 the numeric ChequeNumber value is added to the paid amount and
                 ' also to the change total. Example: PayPrice 500 and ChequeNumber 20 send
                 ' paymentAmount 520 and change 20. A null or non-numeric value counts as 0.
-                receiptPayment.paymentAmount = forTransactionStatus * (dtTransPayDetail.Rows(i)("PayPrice") + chequeNumber)
+                receiptPayment.paymentAmount = amountSign * (dtTransPayDetail.Rows(i)("PayPrice") + chequeNumber)
                 If IsDBNull(dtTransPayDetail.Rows(i)("DisplayName")) = True Then
                     dtTransPayDetail.Rows(i)("DisplayName") = ""
                 End If
@@ -573,7 +573,7 @@ Module ExportSaleAOT
 
                 ' Change adds up over every payment row and carries the void sign, so a voided
                 ' receipt sends negative change.
-                receiptData.change += Convert.ToDouble(forTransactionStatus * chequeNumber)
+                receiptData.change += Convert.ToDouble(amountSign * chequeNumber)
             Next
         Catch ex As Exception
             ' ex.ToString includes the stack trace, so resultText can be long.

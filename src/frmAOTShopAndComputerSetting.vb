@@ -36,8 +36,6 @@ Friend Class frmAOTShopAndComputerSetting
 
   Private Sub InitialShopAndComputerSetting()
     Dim dtbShopAndComputerInfo As DataTable
-    Dim blnHaveData As Boolean
-    Dim blnIsDBNull As Boolean
 
     'Get shop info
     txtShopName.Text = FrontUtil.clsUtilData.POSShopProperty("ProductLevelCode") & " - " & FrontUtil.clsUtilData.POSShopProperty("ProductLevelName")
@@ -52,26 +50,20 @@ Friend Class frmAOTShopAndComputerSetting
     chkSendStockOnlyReceipt.Checked = True
     ' Only the first row for this shop is used; the same holds for the computer config below.
     dtbShopAndComputerInfo = ExportToAOTSQL.GetExportToShopConfig(clsVariable.POSDBUtil, clsVariable.POSConn, FrontUtil.clsUtilData.POSShopID)
-    blnHaveData = (dtbShopAndComputerInfo.Rows.Count > 0)
-    If (blnHaveData) Then
-      blnIsDBNull = IsDBNull(dtbShopAndComputerInfo.Rows(0)("CompanyCode"))
+    If dtbShopAndComputerInfo.Rows.Count > 0 Then
       ' Blank out nulls in the fetched row first, because converting DBNull to the String Text
       ' property throws.
-      If (blnIsDBNull) Then dtbShopAndComputerInfo.Rows(0)("CompanyCode") = ""
-      blnIsDBNull = IsDBNull(dtbShopAndComputerInfo.Rows(0)("ShopCode"))
-      If (blnIsDBNull) Then dtbShopAndComputerInfo.Rows(0)("ShopCode") = ""
-      blnIsDBNull = IsDBNull(dtbShopAndComputerInfo.Rows(0)("RCServerURL"))
-      If (blnIsDBNull) Then dtbShopAndComputerInfo.Rows(0)("RCServerURL") = ""
+      If IsDBNull(dtbShopAndComputerInfo.Rows(0)("CompanyCode")) Then dtbShopAndComputerInfo.Rows(0)("CompanyCode") = ""
+      If IsDBNull(dtbShopAndComputerInfo.Rows(0)("ShopCode")) Then dtbShopAndComputerInfo.Rows(0)("ShopCode") = ""
+      If IsDBNull(dtbShopAndComputerInfo.Rows(0)("RCServerURL")) Then dtbShopAndComputerInfo.Rows(0)("RCServerURL") = ""
       txtAOTCompanyCode.Text = dtbShopAndComputerInfo.Rows(0)("CompanyCode")
       txtAOTShopCode.Text = dtbShopAndComputerInfo.Rows(0)("ShopCode")
       txtRCServerURL.Text = dtbShopAndComputerInfo.Rows(0)("RCServerURL")
       ' The stored month count must fall inside the control's range (0 to 100 by default, as no
       ' limits are set).
       nudNumberMonthForKeepLog.Value = CType(dtbShopAndComputerInfo.Rows(0)("KeepSendLogMonth"), Decimal)
-      ' The flag here holds whether SendStockOnlyReceipt equals 1, not a null test; any other
-      ' value clears the box.
-      blnIsDBNull = (dtbShopAndComputerInfo.Rows(0)("SendStockOnlyReceipt") = 1)
-      If (blnIsDBNull) Then
+      ' Any value other than 1 clears the box.
+      If dtbShopAndComputerInfo.Rows(0)("SendStockOnlyReceipt") = 1 Then
         chkSendStockOnlyReceipt.Checked = True
       Else
         chkSendStockOnlyReceipt.Checked = False
@@ -84,16 +76,11 @@ Friend Class frmAOTShopAndComputerSetting
     txtAOTPOSIPAddress.Text = ""
     txtAOTPOSMACAddress.Text = ""
     dtbShopAndComputerInfo = ExportToAOTSQL.GetExportToComputerConfig(clsVariable.POSDBUtil, clsVariable.POSConn, FrontUtil.clsUtilData.POSComputerID)
-    blnHaveData = (dtbShopAndComputerInfo.Rows.Count > 0)
-    If (blnHaveData) Then
-      blnIsDBNull = IsDBNull(dtbShopAndComputerInfo.Rows(0)("POSID"))
-      If (blnIsDBNull) Then dtbShopAndComputerInfo.Rows(0)("POSID") = ""
-      blnIsDBNull = IsDBNull(dtbShopAndComputerInfo.Rows(0)("POSName"))
-      If (blnIsDBNull) Then dtbShopAndComputerInfo.Rows(0)("POSName") = ""
-      blnIsDBNull = IsDBNull(dtbShopAndComputerInfo.Rows(0)("POSIPAddress"))
-      If (blnIsDBNull) Then dtbShopAndComputerInfo.Rows(0)("POSIPAddress") = ""
-      blnIsDBNull = IsDBNull(dtbShopAndComputerInfo.Rows(0)("MACAddress"))
-      If (blnIsDBNull) Then dtbShopAndComputerInfo.Rows(0)("MACAddress") = ""
+    If dtbShopAndComputerInfo.Rows.Count > 0 Then
+      If IsDBNull(dtbShopAndComputerInfo.Rows(0)("POSID")) Then dtbShopAndComputerInfo.Rows(0)("POSID") = ""
+      If IsDBNull(dtbShopAndComputerInfo.Rows(0)("POSName")) Then dtbShopAndComputerInfo.Rows(0)("POSName") = ""
+      If IsDBNull(dtbShopAndComputerInfo.Rows(0)("POSIPAddress")) Then dtbShopAndComputerInfo.Rows(0)("POSIPAddress") = ""
+      If IsDBNull(dtbShopAndComputerInfo.Rows(0)("MACAddress")) Then dtbShopAndComputerInfo.Rows(0)("MACAddress") = ""
       txtAOTPOSID.Text = dtbShopAndComputerInfo.Rows(0)("POSID")
       txtAOTPOSName.Text = dtbShopAndComputerInfo.Rows(0)("POSName")
       txtAOTPOSIPAddress.Text = dtbShopAndComputerInfo.Rows(0)("POSIPAddress")
