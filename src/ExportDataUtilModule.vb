@@ -5,13 +5,12 @@ Module ExportDataUtilModule
     ''' new file starts each day.
     ''' </summary>
     Friend Function WriteTextToExportLogFile(ByVal logFolderName As String, ByVal logFileName As String, ByVal strData As String) As Boolean
-        Dim usaCulture As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
+        Dim invariantCulture As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
 
         Dim fs As System.IO.FileStream
 
         Dim rFile As String
         Dim objWriter As System.IO.StreamWriter = Nothing
-        Dim ex As Exception
 
         Dim strFilePath As String = System.Windows.Forms.Application.StartupPath & System.IO.Path.DirectorySeparatorChar & "Log"
 
@@ -26,7 +25,7 @@ Module ExportDataUtilModule
 
         ' InvariantCulture keeps the file-name date Gregorian whatever the machine's locale. The
         ' line timestamp below uses the current culture.
-        strFilePath = strFilePath & System.IO.Path.DirectorySeparatorChar & logFileName & "_" & Now.ToString("ddMMyyyy", usaCulture) & ".txt"
+        strFilePath = strFilePath & System.IO.Path.DirectorySeparatorChar & logFileName & "_" & Now.ToString("ddMMyyyy", invariantCulture) & ".txt"
 
         Try
             fs = New System.IO.FileStream(strFilePath, FileMode.Append, FileAccess.Write, FileShare.Write)
@@ -36,7 +35,7 @@ Module ExportDataUtilModule
             objWriter.WriteLine(rFile)
             objWriter.Close()
             fs.Close()
-        Catch ex
+        Catch ex As Exception
             ' Only open or write failures return False. Directory creation sits outside Try and
             ' throws.
             CloseWriterAfterFailure(objWriter)

@@ -172,7 +172,7 @@ Partial Friend Class frmExportSaleToAirport
     ''' case.
     ''' </summary>
     Private Function WriteTextToExportAirportLogFile(ByVal strData As String) As Boolean
-        Dim myCulture As CultureInfo = CultureInfo.InvariantCulture
+        Dim invariantCulture As CultureInfo = CultureInfo.InvariantCulture
         Dim fileName As String = Application.StartupPath & System.IO.Path.DirectorySeparatorChar & "Log" & System.IO.Path.DirectorySeparatorChar & "LogForExportToAirport"
 
         ' The Log folder is created first because opening the file in Append mode does not create
@@ -183,7 +183,7 @@ Partial Friend Class frmExportSaleToAirport
 
         ' One log file per day. The date part of the name uses the ddMMyyyy pattern with the
         ' invariant culture.
-        fileName = fileName & System.IO.Path.DirectorySeparatorChar & "ExportAirport_" & Now.ToString("ddMMyyyy", myCulture) & ".txt"
+        fileName = fileName & System.IO.Path.DirectorySeparatorChar & "ExportAirport_" & Now.ToString("ddMMyyyy", invariantCulture) & ".txt"
 
         Try
             Dim objFile As New FileStream(fileName, FileMode.Append, FileAccess.Write, FileShare.Write)

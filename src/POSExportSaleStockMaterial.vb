@@ -115,7 +115,7 @@ Public Class POSExportSaleStockMaterial
                                           ByVal startDate As String, ByVal endDate As String,
                                           ByVal shopID As Integer, ByVal exportTextFileFolder As String,
                                    ByVal exportTextFileName As String, ByRef resultText As String) As Boolean
-        Dim ciUS As CultureInfo = CultureInfo.InvariantCulture
+        Dim invariantCulture As CultureInfo = CultureInfo.InvariantCulture
         ' readMsg is moved forward before each stage so a failure message tells which stage it
         ' came from.
         Dim readMsg As String = "Start Write Data"
@@ -129,12 +129,12 @@ Public Class POSExportSaleStockMaterial
                                                                                                     startDate, endDate)
 
             Dim exportDataString As String
-            Dim fileText As String = exportTextFileFolder & exportTextFileName
+            Dim filePath As String = exportTextFileFolder & exportTextFileName
 
             ' Append creates a missing file and adds to an existing one. A second run with the
             ' same file name therefore extends that file and writes a second header if headers are
             ' enabled.
-            Dim fs As IO.FileStream = New IO.FileStream(fileText, IO.FileMode.Append, IO.FileAccess.Write, IO.FileShare.Write)
+            Dim fs As IO.FileStream = New IO.FileStream(filePath, IO.FileMode.Append, IO.FileAccess.Write, IO.FileShare.Write)
             sw = New IO.StreamWriter(fs)
             readMsg = "Write Data To Text File"
 
@@ -153,10 +153,10 @@ Public Class POSExportSaleStockMaterial
                 For Each stockMaterial As StockMaterial_Data In saleStockMaterialData.StockMaterialList
                     ' The invariant culture keeps separators and month names the same whatever the
                     ' machine's regional settings are.
-                    strDate = saleStockMaterialData.StockDate.ToString(saleStockConfig.StringFormat_Date, ciUS)
+                    strDate = saleStockMaterialData.StockDate.ToString(saleStockConfig.StringFormat_Date, invariantCulture)
                     ' The amount uses the invariant culture too, so a decimal comma can never be
                     ' taken for a "," delimiter. For example, 1234.5 with "0.00" gives "1234.50".
-                    recAmount = stockMaterial.Amount.ToString(saleStockConfig.StringFormat_Qty, ciUS)
+                    recAmount = stockMaterial.Amount.ToString(saleStockConfig.StringFormat_Qty, invariantCulture)
                     exportDataString = CreateStringForExportSaleMaterail(saleStockConfig.Delimeter, _
                                                                           strDate, saleStockConfig.BrandCode, _
                                                                               saleStockMaterialData.ShopCode, saleStockMaterialData.ShopName, _
@@ -191,7 +191,7 @@ Public Class POSExportSaleStockMaterial
                                        ByVal startDate As String, ByVal endDate As String,
                                        ByVal shopID As Integer, ByVal exportTextFileFolder As String,
                                 ByVal exportTextFileName As String, ByRef resultText As String) As Boolean
-        Dim ciUS As CultureInfo = CultureInfo.InvariantCulture
+        Dim invariantCulture As CultureInfo = CultureInfo.InvariantCulture
         Dim readMsg As String = "Start Write Data"
         WriteTextToExportLogFile(SALESTOCK_EXPORTLOGFOLDER, SALESTOCK_EXPORTLOGFILE, "SaleStock Product Export File Name : " & exportTextFileName)
         Dim sw As IO.StreamWriter = Nothing
@@ -203,9 +203,9 @@ Public Class POSExportSaleStockMaterial
                                                                                                     startDate, endDate)
 
             Dim exportDataString As String
-            Dim fileText As String = exportTextFileFolder & exportTextFileName
+            Dim filePath As String = exportTextFileFolder & exportTextFileName
 
-            Dim fs As IO.FileStream = New IO.FileStream(fileText, IO.FileMode.Append, IO.FileAccess.Write, IO.FileShare.Write)
+            Dim fs As IO.FileStream = New IO.FileStream(filePath, IO.FileMode.Append, IO.FileAccess.Write, IO.FileShare.Write)
             sw = New IO.StreamWriter(fs)
             readMsg = "Write Data To Text File"
 
@@ -219,8 +219,8 @@ Public Class POSExportSaleStockMaterial
             Dim recAmount As String
             For Each saleStockProductData As SaleStockProduct_Data In saleStockProductDataList
                 For Each stockProduct As StockProduct_Data In saleStockProductData.StockProductList
-                    strDate = saleStockProductData.StockDate.ToString(saleStockConfig.StringFormat_Date, ciUS)
-                    recAmount = stockProduct.Amount.ToString(saleStockConfig.StringFormat_Qty, ciUS)
+                    strDate = saleStockProductData.StockDate.ToString(saleStockConfig.StringFormat_Date, invariantCulture)
+                    recAmount = stockProduct.Amount.ToString(saleStockConfig.StringFormat_Qty, invariantCulture)
                     ' SaleMode is an Integer and is converted to text implicitly for the string
                     ' parameter.
                     exportDataString = CreateStringForExportSaleProduct(saleStockConfig.Delimeter, _
@@ -261,33 +261,27 @@ Public Class POSExportSaleStockMaterial
     ''' amount. The header call must list the same columns in the same order.
     ''' </summary>
     Private Shared Function CreateStringForExportSaleMaterail(ByVal delimeter As String, ByVal strSaleDate As String, ByVal strBrandCode As String, ByVal strShopCode As String, ByVal strShopName As String, ByVal strDocType As String, ByVal strMaterialCode As String, ByVal strMaterialName As String, ByVal strAmount As String) As String
-        Dim retString As String
-        Dim lsepa As String = delimeter
-        retString = ReplaceDelimeterInString(strSaleDate, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strBrandCode, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strShopCode, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strDocType, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strMaterialCode, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strMaterialName, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strAmount, lsepa)
-        Return retString
+        Return ReplaceDelimeterInString(strSaleDate, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strBrandCode, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strShopCode, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strDocType, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strMaterialCode, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strMaterialName, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strAmount, delimeter)
     End Function
 
     ''' <summary>
     ''' Same order as the material line, with sale mode appended as the last column.
     ''' </summary>
     Private Shared Function CreateStringForExportSaleProduct(ByVal delimeter As String, ByVal strSaleDate As String, ByVal strBrandCode As String, ByVal strShopCode As String, ByVal strShopName As String, ByVal strDocType As String, ByVal strProductCode As String, ByVal strProductName As String, ByVal strAmount As String, ByVal strSaleMode As String) As String
-        Dim retString As String
-        Dim lsepa As String = delimeter
-        retString = ReplaceDelimeterInString(strSaleDate, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strBrandCode, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strShopCode, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strDocType, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strProductCode, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strProductName, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strAmount, lsepa) & _
-            lsepa & ReplaceDelimeterInString(strSaleMode, lsepa)
-        Return retString
+        Return ReplaceDelimeterInString(strSaleDate, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strBrandCode, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strShopCode, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strDocType, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strProductCode, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strProductName, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strAmount, delimeter) & _
+            delimeter & ReplaceDelimeterInString(strSaleMode, delimeter)
     End Function
 
     ''' <summary>
@@ -332,7 +326,7 @@ Public Class POSExportSaleStockMaterial
             End If
         End If
 
-        Dim ciUS As CultureInfo = CultureInfo.InvariantCulture
+        Dim invariantCulture As CultureInfo = CultureInfo.InvariantCulture
         Dim saleStockConfig As SaleStockConfig_Data = SaleStockConfig_Data.NewExportConfig(SaleStockMaterialSQL.GetExportInvOnCloudConfig(dbUtil, objCnn))
         Dim shopCode As String = POSDBSQLFront.POSUtilSQL.GetShopCode(dbUtil, objCnn, shopID)
         Dim headerFileName As String
@@ -348,8 +342,8 @@ Public Class POSExportSaleStockMaterial
         ' ddMMyyyy>_<now ddMMyyyyHHmmss>.csv. The timestamp gives a new file per run unless two
         ' runs fall in the same second, in which case they append to one file.
         saleSummaryFile = headerFileName & "_" & saleStockConfig.BrandCode & "_" & shopCode & "_" & _
-                          startDate.ToString("ddMMyyyy", ciUS) & "_" & endDate.ToString("ddMMyyyy", ciUS) & "_" & _
-                          Now.ToString("ddMMyyyyHHmmss", ciUS) & ".csv"
+                          startDate.ToString("ddMMyyyy", invariantCulture) & "_" & endDate.ToString("ddMMyyyy", invariantCulture) & "_" & _
+                          Now.ToString("ddMMyyyyHHmmss", invariantCulture) & ".csv"
         ' These strings are inserted into the SQL text as they are, so they must already be valid
         ' MySQL date literals.
         Dim strStartDate As String = FormatDateForMySQL(startDate)
@@ -357,11 +351,11 @@ Public Class POSExportSaleStockMaterial
         Dim readMsg As String
         Select Case saleStockMode
             Case EXPORTTEXTFILE_INVENTORYONCLOUD_MATERIAL
-                readMsg = "Export SaleStock Material : StartDate = " & startDate.ToString("dd/MM/yyyy", ciUS) & ", EndDate = " & endDate.ToString("dd/MM/yyyy", ciUS)
+                readMsg = "Export SaleStock Material : StartDate = " & startDate.ToString("dd/MM/yyyy", invariantCulture) & ", EndDate = " & endDate.ToString("dd/MM/yyyy", invariantCulture)
                 WriteTextToExportLogFile(SALESTOCK_EXPORTLOGFOLDER, SALESTOCK_EXPORTLOGFILE, readMsg)
                 Return ExportSaleStockMaterialToCSV(dbUtil, objCnn, saleStockConfig, strStartDate, strEndDate, shopID, exportTextFileFolder, saleSummaryFile, resultText)
             Case EXPORTTEXTFILE_INVENTORYONCLOUD_PRODUCT
-                readMsg = "Export SaleStock Product : StartDate = " & startDate.ToString("dd/MM/yyyy", ciUS) & ", EndDate = " & endDate.ToString("dd/MM/yyyy", ciUS)
+                readMsg = "Export SaleStock Product : StartDate = " & startDate.ToString("dd/MM/yyyy", invariantCulture) & ", EndDate = " & endDate.ToString("dd/MM/yyyy", invariantCulture)
                 WriteTextToExportLogFile(SALESTOCK_EXPORTLOGFOLDER, SALESTOCK_EXPORTLOGFILE, readMsg)
                 Return ExportSaleStockProductToCSV(dbUtil, objCnn, saleStockConfig, strStartDate, strEndDate, shopID, exportTextFileFolder, saleSummaryFile, resultText)
             Case Else
