@@ -3,7 +3,7 @@ Imports Xunit
 Imports FrontUtil
 Imports POSExportDataToOtherSystem
 
-''' <summary>The AOT revenue-code jobs J13-J18 through POSExportDataToOtherSystem and ExportSaleAOT.</summary>
+''' <summary>The AOT revenue-code jobs through POSExportDataToOtherSystem and ExportSaleAOT.</summary>
 Public Class AotTests
     ''' <summary>
     ''' AOT settings of shop 2 and computer 1 (rcServerURL "" leaves the POS unregistered), and a

@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports FrontUtil
 
 ''' <summary>
-''' J9-J12: TRCloud and BuzzeBee sends through POSExportDataToOtherSystem. The stand-ins write
+''' TRCloud and BuzzeBee sends through POSExportDataToOtherSystem. The stand-ins write
 ''' each sent record as a line of Outbox\TRCloud.txt or Outbox\BuzzeBee.txt under the startup path.
 ''' </summary>
 Public Class TRCloudBuzzeBeeTests
